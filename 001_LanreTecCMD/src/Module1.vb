@@ -1,0 +1,260 @@
+Imports System.IO
+Imports System.Security.Cryptography
+Imports System.Text
+Imports System.Net
+Imports Microsoft.Win32
+Imports System.Security.Permissions
+Imports System.IO.Compression
+
+Module Module1
+    Private Const St As Long = &H5200I
+    Public mypath As String = IIf(Right(My.Application.Info.DirectoryPath, 1) = "\", My.Application.Info.DirectoryPath, My.Application.Info.DirectoryPath + "\")
+    Public M5 As New MD5CryptoServiceProvider '用于计算MD5
+    Public strSeparators As Char() = {":"}
+    Public CO As New Text.UTF8Encoding
+    Public d As New WebClient
+    Public UN, PD As String
+    Public Mode As Byte
+    Public t() As Byte
+    Public t1 As Long
+    Public t2 As Byte
+    Public t3 As Long
+    Public t4 As Byte
+    Public FF() As Byte
+    Public strComplete As String
+    Public strWords() As String
+    Public tp As Process
+    Sub Main()
+        Mode = 0
+        t1 = St
+        t1 += 1
+        Try
+            FF = My.Computer.FileSystem.ReadAllBytes(Reflection.Assembly.GetExecutingAssembly.Location)
+            Mode = FF(t1)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            MsgBox("错误，请重新运行LanreTec")
+            End
+        End Try
+        If Mode = 0 Then
+            MsgBox("程序需要LanreTec初始化，无法单独使用")
+            End
+        End If
+        If Mode = 3 Then GoTo SG
+        '不循环直接跳转
+        t1 += 1
+        t2 = FF(t1)
+        ReDim t(t2 - 1)
+        For I As Integer = 0 To t2 - 1
+            t1 += 1
+            t(I) = FF(t1)
+        Next
+        UN = CO.GetString(t)
+        t1 += 1
+        t2 = FF(t1)
+        ReDim t(t2 - 1)
+        For I As Integer = 0 To t2 - 1
+            t1 += 1
+            t(I) = FF(t1)
+        Next
+        PD = "username=" + UN + "&hash=" + CO.GetString(t) + "&launcher=LanreTec"
+        Select Case Mode
+            Case 1
+                Console.WriteLine("正在使用MineLogin登陆")
+                Dim result As String
+                Try
+                    result = http_post("http://www.minelogin.cc/ml/login.php", CO.GetBytes(PD))
+                Catch ex As Exception
+                    MsgBox(ex.Message)
+                    Exit Sub
+                End Try
+                Select Case Val(result)
+                    Case 0
+                        MsgBox("使用时出现网络问题")
+                        If Mode = 2 Then End
+                    Case 1
+                        MsgBox("用户名或密码不合法")
+                        If Mode = 2 Then End
+                    Case 2
+                        MsgBox("使用时出现内部错误")
+                        If Mode = 2 Then End
+                    Case 3
+                        MsgBox("用户不存在,请注册")
+                        If Mode = 2 Then End
+                    Case 4
+                        MsgBox("需要验证")
+                        If Mode = 2 Then End
+                    Case 5
+                        MsgBox("密码错误,请使用LanreTec重新初始化")
+                        If Mode = 2 Then End
+                    Case 100
+                        Console.WriteLine("认证成功")
+                    Case Else
+                        MsgBox(result)
+                        Exit Select
+                End Select
+            Case 2
+                Console.WriteLine("正在进行正版登陆验证")
+                Dim result As String
+                Dim words() As String
+                result = http_post("http://login.minecraft.net", CO.GetBytes("user=" + UN + "&password=" + CO.GetString(t) + "&version=14"), 1)
+                words = result.Split(Chr(58))
+                If UBound(words) <> 5 Then
+                    MsgBox("登录失败" + vbNewLine + result)
+                    End
+                End If
+                Console.WriteLine("minecraft认证成功")
+                UN = words(2) + " " + words(3)
+            Case 4
+                Console.WriteLine("正在使用skinme登陆")
+                Dim ul As skinme.UserList
+                Dim SplitData() As String
+                ul = GetUserListFromSkinme(UN, CO.GetString(t))
+                If ul.IsErr Then
+                    Exit Sub
+                End If
+                If UBound(ul.List) = 0 Then
+                    UN = ul.[char](0) + " " + ul.List(0)
+                Else
+                    Console.WriteLine("请选择一个角色")
+                    For i = 0 To UBound(ul.List)
+                        Console.WriteLine((i + 1).ToString() + ":" + ul.List(i))
+                    Next
+                    Dim c As Char = ChrW(Console.Read())
+                    If (Int(Val(c)) <= 0) Or (Int(Val(c)) > UBound(ul.List) + 1) Then
+                        MsgBox("输入错误！")
+                        End
+                    End If
+                    Dim c2 As String = getUserDataFromSkinme(ul.Name, ul.Pwd, ul.[char](Val(c) - 1))
+                    SplitData = c2.Split(Chr(58))
+                    Select Case SplitData(0)
+                        Case 0
+                            MsgBox("登录失败！" + vbNewLine + SplitData(1))
+                            End
+                        Case 1
+                            SplitData = SplitData(1).Split(Chr(44))
+                            UN = SplitData(0) + " " + SplitData(1)
+                    End Select
+                End If
+            Case Else
+        End Select
+SG:
+        SG(UN)
+        End
+    End Sub
+    Sub SG(ByVal UN1 As String)
+        Dim JavaOption, GameOption As String
+        Dim b As Byte, opt As String
+        Try
+            t1 += 1
+            t2 = FF(t1)
+            b = t2
+            If b = 1 Then
+                t1 += 1
+                t2 = FF(t1)
+                ReDim t(t2 - 1)
+                For I As Integer = 0 To t2 - 1
+                    t1 += 1
+                    t(I) = FF(t1)
+                Next
+                opt = CO.GetString(t)
+            End If
+            t1 += 1
+            t2 = FF(t1)
+            ReDim t(t2 - 1)
+            For I As Integer = 0 To t2 - 1
+                t1 += 1
+                t(I) = FF(t1)
+            Next
+            JavaOption = CO.GetString(t)
+            t1 += 1
+            t2 = FF(t1)
+            t1 += 1
+            t4 = FF(t1)
+            ReDim t(t4 * 256 + (t2 - 1))
+            For I As Integer = 0 To t4 * 256 + (t2 - 1)
+                t1 += 1
+                t(I) = FF(t1)
+            Next
+            GameOption = Replace(CO.GetString(t), "%UN", UN1)
+            If b = 1 Then
+                Start_Game(JavaOption, GameOption, 1, opt)
+            End If
+            If b = 2 Then
+                Start_Game(JavaOption, GameOption)
+            End If
+        Catch ex As Exception
+            MsgBox("错误，请重新运行LanreTec")
+            End
+        End Try
+    End Sub
+    Function http_post(ByVal geturl As String, ByVal text() As Byte, Optional ByVal mode As Byte = 0) As String
+        Try
+            Dim myHttpWebRequest As HttpWebRequest = CType(WebRequest.Create(geturl), HttpWebRequest)
+            myHttpWebRequest.Method = "POST"
+            myHttpWebRequest.ContentType = "application/x-www-form-urlencoded"
+            If mode = 1 Then
+                myHttpWebRequest.ProtocolVersion = New Version(1, 1)
+                myHttpWebRequest.Accept = "*/*"
+                myHttpWebRequest.UserAgent = "Mozilla/4.0 (compatible)"
+                myHttpWebRequest.Headers("Accept-Encoding") = "gzip, deflate"
+            Else
+                myHttpWebRequest.ProtocolVersion = New Version(1, 0)
+            End If
+            myHttpWebRequest.ContentLength = text.Length
+            Dim requestStream As System.IO.Stream = myHttpWebRequest.GetRequestStream()
+            requestStream.Write(text, 0, text.Length)
+            Dim response As WebResponse = myHttpWebRequest.GetResponse()
+            If mode = 1 Then
+                Dim gzip As New GZipStream(response.GetResponseStream, CompressionMode.Decompress)
+                Dim s1 As New MemoryStream
+                Dim data(99) As Byte
+                Dim l1 As Integer
+                l1 = 0
+                Do
+                    l1 = gzip.Read(data, 0, 100)
+                    If l1 = 0 Then Exit Do
+                    s1.Write(data, 0, l1)
+                Loop
+                Dim Sr As String
+                Sr = CO.GetString(s1.ToArray)
+                Return Sr
+            Else
+                Dim B(2) As Byte
+                Dim S As IAsyncResult = response.GetResponseStream.BeginRead(B, 0, 3, Nothing, Nothing)
+                response.GetResponseStream.EndRead(S)
+                Return CO.GetString(B)
+            End If
+        Catch e As System.Net.WebException
+            Return Replace(e.Message.ToString, "The remote server returned an error: (500) Internal Server Error.", "500错误")
+        Catch e As System.Exception
+            Return e.Message
+        End Try
+    End Function
+    Private Sub Start_Game(ByVal JavaCMD As String, ByVal GameCMD As String, Optional ByVal OLD As Byte = 0, Optional ByVal Path As String = "")
+        Dim a As Object
+        Dim Shell = CreateObject("Wscript.Shell")
+        a = Shell.Environment("Process")
+        If Path = "" Then Path = mypath
+        If OLD = 1 Then
+            a("APPDATA") = Path
+        Else
+            a("APPDATA") = mypath
+        End If
+        tp = New Process
+        With tp.StartInfo
+            .FileName = JavaCMD
+            .Arguments = GameCMD
+            If OLD = 1 Then
+                .WorkingDirectory = Path + ".minecraft\bin\"
+            Else
+                .WorkingDirectory = mypath
+            End If
+        End With
+        Try
+            tp.Start()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+End Module
