@@ -1,4 +1,4 @@
-Option Compare Text
+﻿Option Compare Text
 Imports Microsoft.Win32
 Imports System.Text
 
@@ -449,6 +449,7 @@ Friend Module BaseMain
 #本文件中的定义将替代启动器中的显示内容
 args:"
     Friend DownLoadState() As DP
+    Public RarPath As String
 #End Region
 
 

@@ -123,6 +123,11 @@ Public Class FrmDownLoad
 
     Friend t As String
 
+    Public is_hide As Boolean
+    Public need_stop As Boolean
+    Public Delegate Sub ActiveFrm() '窗体激活
+    Public AtF As New ActiveFrm(AddressOf ActFrm)
+
     Public Sub New(List As Queue(Of String), Optional Title As String = "libraries", Optional DownBefore As DownRun = Nothing, Optional DownAfter As DownRun = Nothing)
         InitializeComponent()
 
@@ -198,6 +203,10 @@ Public Class FrmDownLoad
     End Sub
 
     Private Sub FrmDownLoad_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        ' On Windows shutdown End quits instead, since cancelling would block logoff.
+        If (e.CloseReason() = CloseReason.WindowsShutDown) Then
+            End
+        End If
         ' Only a close by the user asks for confirmation. The worker ends the dialog by hiding it,
         ' not closing it.
         If e.CloseReason = CloseReason.UserClosing Then
@@ -212,7 +221,30 @@ Public Class FrmDownLoad
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         If MsgBox(language.langMsg(17), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Abort()
+            need_stop = True
+            Button1.Enabled = False
         End If
+    End Sub
+
+    Private Sub FrmDownload_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        is_hide = False
+        need_stop = False
+    End Sub
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        is_hide = True
+        Hide()
+    End Sub
+    Public Sub PrintText(ByVal txt As String)
+        ' Selecting the added index scrolls to the newest line; DoEvents lets the list repaint
+        ' during long work on the UI thread.
+        ListBox1.SelectedIndex = ListBox1.Items.Add(txt)
+        My.Application.DoEvents()
+    End Sub
+    Public Sub ActFrm()
+        Try
+            Me.Activate()
+        Catch
+        End Try
     End Sub
 
     ''' <summary>

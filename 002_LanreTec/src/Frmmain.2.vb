@@ -4,7 +4,7 @@ Namespace LanreTec
 Partial Friend Class Frmmain
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         Dim IsFirstTime As Boolean
         Dim Info As BaseLogin.LoginRT
         ' SaveBMCLAPI keeps the source setting because the download retry below turns BMCLAPI off.
@@ -58,7 +58,7 @@ Partial Friend Class Frmmain
                 If IsFirstTime Then
                     MsgBox(langMsg(72).Replace("\n", vbCrLf)) : BMCLAPI = SaveBMCLAPI : GoTo 165
                 Else
-                    Init()
+                    BaseDownload.Init()
                     IsFirstTime = True
                     GoTo 1
                 End If
@@ -202,9 +202,9 @@ Partial Friend Class Frmmain
         ' TextBox3.
         If CheckBox1.Checked Then
             If ListBox3.SelectedIndex < 1 Then
-                r(ListBox1.SelectedIndex, TextBox1.Text, SelVersion, TextBox2.Text)
+                BuildEXE.BuildPWD(ListBox1.SelectedIndex, TextBox1.Text, SelVersion, TextBox2.Text)
             Else
-                r(ListBox1.SelectedIndex, TextBox1.Text, SelVersion, TextBox2.Text, ListBox3.SelectedIndex, TextBox3.Text)
+                BuildEXE.BuildPWD(ListBox1.SelectedIndex, TextBox1.Text, SelVersion, TextBox2.Text, ListBox3.SelectedIndex, TextBox3.Text)
             End If
         End If
 
@@ -226,7 +226,7 @@ Partial Friend Class Frmmain
             Case MC_info_.V16
                 ' Carriage returns are stripped from OutInfo, and the last argument is True only
                 ' for the service at index 3.
-                Launcher.u(ListBox1.SelectedIndex, TextBox2.Text, Info.UN, SelVersion, Info.SID, Info.OutInfo.Replace(vbCr, ""), MC_Info(ListBox1.SelectedIndex).Args, CheckBox7.Checked, IIf(ListBox3.SelectedIndex = 3, True, False))
+                Launcher.Launcher(ListBox1.SelectedIndex, TextBox2.Text, Info.UN, SelVersion, Info.SID, Info.OutInfo.Replace(vbCr, ""), MC_Info(ListBox1.SelectedIndex).Args, CheckBox7.Checked, IIf(ListBox3.SelectedIndex = 3, True, False))
         End Select
 
 165:
@@ -244,7 +244,7 @@ Partial Friend Class Frmmain
         End With
         DownStr.DownloadStringAsync(NewOfficalUrl & "version_manifest.json")
     End Sub
-    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
         Refresh_List()
     End Sub
 
@@ -352,7 +352,7 @@ Partial Friend Class Frmmain
         Next
     End Sub
 
-    Private Sub TreeView1_AfterSelect(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub TreeView1_AfterSelect(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
         Dim Main As String = e.Node.FullPath
         ' A path without ':' is a group node, so the button is disabled. Under the latest node the
         ' version is the third ':' part, elsewhere the second.
@@ -374,14 +374,14 @@ Partial Friend Class Frmmain
         Button2.Enabled = True
     End Sub
 
-    Private Sub LabINFO_Changed(sender As System.Object, e As System.EventArgs)
+    Private Sub LabINFO_Changed(sender As System.Object, e As System.EventArgs) Handles LabINFO.TextChanged
         ' Assigning Text again raises this handler once more, but no "\n" is left by then, so that
         ' assignment changes nothing and the chain stops.
         LabINFO.Text = LabINFO.Text.Replace("\n", vbCrLf)
     End Sub
 
 
-    Private Sub TabContro_Selected(sender As System.Object, e As System.Windows.Forms.TabControlEventArgs)
+    Private Sub TabContro_Selected(sender As System.Object, e As System.Windows.Forms.TabControlEventArgs) Handles TabControl1.Selected, TabControl3.Selected
         Select Case TabControl1.SelectedIndex
             Case 0
                 ' Leaving for the main tab blanks every browser created so far before the
@@ -405,7 +405,7 @@ Partial Friend Class Frmmain
 
                     End Try
                 End Try
-                RaiseEvent NomalEvent()
+                RaiseEvent Nomal()
             Case 1
                 Select Case TabControl3.SelectedIndex
                     Case 0
@@ -415,10 +415,10 @@ Partial Friend Class Frmmain
                             '游戏列表为空，加载列表
                             Refresh_List()
                         End If
-                        RaiseEvent NomalEvent()
+                        RaiseEvent Nomal()
                     Case 1
                         If ForgeInstaller1.Inited = False Then ForgeInstaller1.Init()
-                        RaiseEvent MaxEvent()
+                        RaiseEvent Max()
                     Case 2
                         ' Browsers are created on the first visit and reused; the page is reloaded
                         ' on every visit.
@@ -436,7 +436,7 @@ Partial Friend Class Frmmain
                             OptiFineS.Image = My.Resources.IMG_stop
                         End If
                         WebOptiFine.Url = New Uri("http://optifine.net/downloads.php")
-                        RaiseEvent MaxEvent()
+                        RaiseEvent Max()
                     Case 3
                         If WebMod Is Nothing Then
                             WebMod = New WebBrowser
@@ -452,7 +452,7 @@ Partial Friend Class Frmmain
                             ModsS.Image = My.Resources.IMG_stop
                         End If
                         WebMod.Url = New Uri("http://www.mcbbs.net/thread-368190-1-1.html")
-                        RaiseEvent MaxEvent()
+                        RaiseEvent Max()
                     Case 4
                         If WebBaiduPan Is Nothing Then
                             WebBaiduPan = New WebBrowser
@@ -463,20 +463,20 @@ Partial Friend Class Frmmain
                             WebBaiduPan.ScriptErrorsSuppressed = True
                         End If
                         WebBaiduPan.Url = New Uri("http://" & UpdateURL & ":88/Support/LanreTec/baidupan.htm")
-                        RaiseEvent MaxEvent()
+                        RaiseEvent Max()
                     Case Else
                         If TabControl3.SelectedTab.Tag.ToLower Is Nothing Then
-                            RaiseEvent NomalEvent()
+                            RaiseEvent Nomal()
                             Exit Sub
                         ElseIf TabControl3.SelectedTab.Tag.ToLower = "max" Then
-                            RaiseEvent MaxEvent()
+                            RaiseEvent Max()
                         Else
-                            RaiseEvent NomalEvent()
+                            RaiseEvent Nomal()
                         End If
                 End Select
             Case 3
                 TextBox6.Text = TextBox1.Text
-                RaiseEvent NomalEvent()
+                RaiseEvent Nomal()
             Case 4
                 If WebHelp Is Nothing Then
                     WebHelp = New WebBrowser
@@ -488,11 +488,11 @@ Partial Friend Class Frmmain
                     WebHelp.ScriptErrorsSuppressed = True
                 End If
                 WebHelp.Url = New Uri("http://www.mcbbs.net/thread-207431-1-1.html")
-                RaiseEvent MaxEvent()
+                RaiseEvent Max()
             Case 5
-                RaiseEvent NomalEvent() : FreshAddons()
+                RaiseEvent Nomal() : FreshAddons()
             Case Else
-                RaiseEvent NomalEvent()
+                RaiseEvent Nomal()
         End Select
     End Sub
 

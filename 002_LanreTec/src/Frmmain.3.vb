@@ -6,7 +6,7 @@ Partial Class Frmmain
     Inherits System.Windows.Forms.Form
 
 #Region "Baidu"
-    Private Sub WebBaiduPan_Navigating(ByVal sender As System.Windows.Forms.WebBrowser, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs)
+    Private Sub WebBaiduPan_Navigating(ByVal sender As System.Windows.Forms.WebBrowser, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles WebBaiduPan.Navigating
         If InStr(e.Url.ToString, "http") = 0 Then Exit Sub
         If InStr(e.Url.ToString, "baidu") = 0 Then Exit Sub
         If InStr(e.Url.ToString, "pan.baidu") > 0 Then Exit Sub
@@ -49,7 +49,7 @@ Partial Class Frmmain
 #End Region
 #Region "OptiFine方法"
 
-    Private Sub WebOptiFine_Navigating(ByVal sender As System.Windows.Forms.WebBrowser, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs)
+    Private Sub WebOptiFine_Navigating(ByVal sender As System.Windows.Forms.WebBrowser, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles WebOptiFine.Navigating
         If Strings.Right(e.Url.ToString, 4) = ".jar" Then
             If InStr(e.Url.ToString, "OptiFine") > 0 Then
                 Dim Url As String
@@ -77,27 +77,27 @@ Partial Class Frmmain
 
 
 #Region "ModsList"
-    Private Sub ModsMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ModsMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModsMain.Click
         WebMod.Stop()
         WebMod.Url = New Uri("http://www.mcbbs.net/thread-368190-1-1.html")
     End Sub
 
-    Private Sub ModsR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ModsR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModsR.Click
         WebMod.Stop()
         WebMod.Refresh()
     End Sub
 
-    Private Sub ModsS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ModsS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModsS.Click
         WebMod.Stop()
     End Sub
 
-    Private Sub ModsB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ModsB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModsB.Click
         If WebMod.CanGoBack Then
             WebMod.GoBack()
         End If
     End Sub
 
-    Private Sub ModsF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ModsF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModsF.Click
         If WebMod.CanGoForward Then
             WebMod.GoForward()
         End If
@@ -147,21 +147,21 @@ Partial Class Frmmain
         DownLoadTimer.Enabled = True
     End Sub
 
-    Private Sub TimerMsg_Tick(sender As System.Windows.Forms.Timer, e As System.EventArgs)
+    Private Sub TimerMsg_Tick(sender As System.Windows.Forms.Timer, e As System.EventArgs) Handles TimerMsg.Tick
         If MsgQ.Count = 0 Then Exit Sub
         sender.Enabled = False
         MsgQ.Dequeue.Show()
         sender.Enabled = True
     End Sub
 
-    Friend Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) '重装MC
+    Friend Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click '重装MC
         Button2.Enabled = False
         If DownloadMC.p(TreeView1.Tag.ToString, False) Then TabControl1.SelectTab(0)
         Scan_MC()
         Button2.Enabled = True
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
         Select Case ComboBox1.SelectedIndex
             Case 0
                 TextBox4.Text = ""
@@ -170,12 +170,12 @@ Partial Class Frmmain
         End Select
     End Sub
 
-    Private Sub TextBox4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox4.TextChanged
         SaveInfo.JVM_Arguments = TextBox4.Text
     End Sub
 
 
-    Private Sub ListBox1_SelectedIndexChanged(sender As System.Windows.Forms.ListBox, e As System.EventArgs)
+    Private Sub ListBox1_SelectedIndexChanged(sender As System.Windows.Forms.ListBox, e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         If ListBox1.SelectedIndex > -1 Then
             SelectedIndex = ListBox1.SelectedIndex
             Button1.Enabled = True
@@ -188,11 +188,11 @@ Partial Class Frmmain
     End Sub
 
 
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         MsgBox(langMsg(26).Replace("\n", ""))
     End Sub
 
-    Private Sub CheckBox4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox4.CheckedChanged
         CanUpErr = CheckBox4.Checked
     End Sub
 
@@ -236,7 +236,7 @@ Partial Class Frmmain
         End Select
     End Sub
 
-    Private Sub LabUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LabUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabUpdate.Click
         If LabUpdate.Text = langUI(69) Then
             If MsgBox(langMsg(53).Replace("\n", vbCrLf), vbYesNo) = MsgBoxResult.Yes Then
                 System.Diagnostics.Process.Start("http://www.mcbbs.net/thread-119479-1-1.html")
@@ -246,7 +246,7 @@ Partial Class Frmmain
         End If
     End Sub
 
-    Private Sub ListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox2.SelectedIndexChanged
         If ListBox2.SelectedIndex > -1 Then
             Button8.Visible = True
             With UpdateInfo.UpdateInfo(ListBox2.SelectedIndex)
@@ -258,7 +258,7 @@ Partial Class Frmmain
         End If
     End Sub
 
-    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         Select Case UpdateInfo.UpdateInfo(ListBox2.SelectedIndex).FileType
             Case FileType.htm
                 System.Diagnostics.Process.Start(UpdateInfo.UpdateInfo(ListBox2.SelectedIndex).FileUrl)
@@ -302,7 +302,7 @@ Partial Class Frmmain
         End Select
     End Sub
 
-    Private Sub Button9_Click(sender As System.Windows.Forms.Button, ByVal e As System.EventArgs)
+    Private Sub Button9_Click(sender As System.Windows.Forms.Button, ByVal e As System.EventArgs) Handles Button9.Click
         Try
             If TextBox6.Text = "Administrator" Then
                 TextBox6.Text = ""
@@ -369,17 +369,17 @@ Partial Class Frmmain
         End Try
     End Sub
 
-    Private Sub TextBox3_KeyPress(sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox3_KeyPress(sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox3.KeyPress
         If Asc(e.KeyChar) = 13 Then
             Button1_Click(sender, e)
         End If
     End Sub
 
-    Private Sub Button3_Click(sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
         TabControl1.SelectedIndex = 0
     End Sub
 
-    Private Sub TextBox5_TextChanged(sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox5_TextChanged(sender As Object, ByVal e As System.EventArgs) Handles TextBox5.TextChanged
         If TextBox5.Text = "" Then
             Button9.Enabled = False
         Else
@@ -388,10 +388,10 @@ Partial Class Frmmain
 
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         Process.Start("mailto:feedback@launcher.example")
     End Sub
-    Private Sub Button10_Click(sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button10_Click(sender As Object, ByVal e As System.EventArgs) Handles Button10.Click
     End Sub
 
     Private Sub 获取资源文件ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles M2.Click
@@ -419,11 +419,11 @@ Partial Class Frmmain
         DL.Start()
     End Sub
 
-    Private Sub Button11_Click(sender As Object, e As EventArgs)
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
         Process.Start("http://www.mcbbs.net/thread-119479-1-1.html")
     End Sub
 
-    Private Sub ListBox3_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ListBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox3.SelectedIndexChanged
         Select Case ListBox3.SelectedIndex
             Case -1, 0
                 TextBox3.Visible = False
@@ -434,32 +434,32 @@ Partial Class Frmmain
         End Select
     End Sub
 
-    Private Sub OptiFineMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OptiFineMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptiFineMain.Click
         WebOptiFine.Url = New Uri("http://optifine.net/downloads.php")
     End Sub
 
-    Private Sub OptiFineR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OptiFineR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptiFineR.Click
         WebOptiFine.Stop()
         WebOptiFine.Refresh()
     End Sub
 
-    Private Sub OptiFineS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OptiFineS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptiFineS.Click
         WebOptiFine.Stop()
     End Sub
 
-    Private Sub OptiFineB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OptiFineB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptiFineB.Click
         If WebOptiFine.CanGoBack Then
             WebOptiFine.GoBack()
         End If
     End Sub
 
-    Private Sub OptiFineF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OptiFineF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptiFineF.Click
         If WebOptiFine.CanGoForward Then
             WebOptiFine.GoForward()
         End If
     End Sub
 
-    Private Sub Button12_Click(sender As Object, e As EventArgs)
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
         Process.Start("http://pan.baidu.com/share/home?uk=1000000000")
     End Sub
 
@@ -467,7 +467,7 @@ Partial Class Frmmain
         Scan_MC()
     End Sub
 
-    Private Sub WebMod_DocumentCompleted(ByVal sender As System.Windows.Forms.WebBrowser, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
+    Private Sub WebMod_DocumentCompleted(ByVal sender As System.Windows.Forms.WebBrowser, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebMod.DocumentCompleted
         For Each item In sender.Document.Links
             item.SetAttribute("target", "_self")
         Next

@@ -1,4 +1,4 @@
-Option Compare Text
+﻿Option Compare Text
 Imports System.Runtime.InteropServices
 Imports System.Text
 Imports System.Collections.Generic
@@ -12,7 +12,7 @@ Partial Class Frmmain
     Public Delegate Sub MaxEventHandler()
     Public Delegate Sub NomalEventHandler()
 #Region "检查更新"
-    Friend InfoLock As Object
+    Friend InfoLock As New Object
 #End Region
 
     Friend WithEvents ContextMenuStrip2 As System.Windows.Forms.ContextMenuStrip
@@ -44,7 +44,7 @@ Partial Class Frmmain
             MsgBox(ex.Message)
         End Try
     End Sub
-    Private Sub Button15_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button15_Click(sender As System.Object, e As System.EventArgs) Handles Button15.Click
         Memory.ClearAllMemory()
         Label6.Text = Int(My.Computer.Info.AvailablePhysicalMemory / 1024 / 1024) & "MB"
         If Val(TextBox2.Text) < Val(Label6.Text) - 10 Then
@@ -98,7 +98,7 @@ Partial Class Frmmain
 #End Region
 
 #Region "Addons"
-    Private Sub Button17_Click(ByVal sender As System.Windows.Forms.Button, ByVal e As System.EventArgs)
+    Private Sub Button17_Click(ByVal sender As System.Windows.Forms.Button, ByVal e As System.EventArgs) Handles Button17.Click
         If ListBox5.SelectedIndex = -1 Then '-1代表没有选中任何项目
             sender.Enabled = False
             Exit Sub
@@ -117,7 +117,7 @@ Partial Class Frmmain
             End Try
         End With
     End Sub
-    Private Sub ListBox5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox5.SelectedIndexChanged
         Dim Index As Integer = ListBox5.SelectedIndex
         If Index > -1 Then
             With Addons.DLL(Index)
@@ -136,7 +136,7 @@ Partial Class Frmmain
     End Sub
 #End Region
 
-    Private Sub CheckBox6_CheckedChanged(ByVal sender As System.Windows.Forms.CheckBox, ByVal e As System.EventArgs)
+    Private Sub CheckBox6_CheckedChanged(ByVal sender As System.Windows.Forms.CheckBox, ByVal e As System.EventArgs) Handles CheckBox6.CheckedChanged
         If SaveInfo.VerSplit = False AndAlso sender.Checked Then
             MsgBox(language.langMsg(63).Replace("\n", vbCrLf))
         End If
@@ -183,10 +183,10 @@ ReloadAddons:
     End Sub
 
 #Region "设置"
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Memory.ClearMemory()
     End Sub
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Windows.Forms.ComboBox, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Windows.Forms.ComboBox, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         If JavaIniting Then Exit Sub
         Dim Index As Integer = sender.SelectedIndex
         If Index = -1 Then
@@ -219,10 +219,10 @@ ReloadAddons:
             Mem()
         End If
     End Sub
-    Private Sub CheckBox2_CheckedChanged(ByVal Sender As System.Windows.Forms.CheckBox, ByVal e As System.EventArgs)
+    Private Sub CheckBox2_CheckedChanged(ByVal Sender As System.Windows.Forms.CheckBox, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
         If CGCB Then Exit Sub
         If Sender.Checked = False Then
-            Init()
+            BaseDownload.Init()
             BMCLAPI = False
             Exit Sub
         End If
@@ -230,7 +230,7 @@ ReloadAddons:
             BMCL()
             BMCLAPI = True
         Else
-            Init()
+            BaseDownload.Init()
             BMCLAPI = False
             CGCB = True
             Sender.Checked = False
@@ -238,29 +238,29 @@ ReloadAddons:
         End If
     End Sub
 #Region "意见反馈"
-    Private Sub TimerLMsg_Tick(ByVal sender As System.Windows.Forms.Timer, ByVal e As System.EventArgs)
+    Private Sub TimerLMsg_Tick(ByVal sender As System.Windows.Forms.Timer, ByVal e As System.EventArgs) Handles TimerLMsg.Tick
         sender.Enabled = False
         Button9.Enabled = True
     End Sub
-    Private Sub Label19_MouseClick(ByVal sender As System.Windows.Forms.Label, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Label19_MouseClick(ByVal sender As System.Windows.Forms.Label, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label19.MouseClick
         ContextMenuStrip2.Show(New Point(Label19.PointToScreen(Point.Empty).X + e.Location.X, Label19.PointToScreen(Point.Empty).Y + e.Location.Y))
     End Sub
-    Private Sub 中文简体ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 中文简体ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 中文简体ToolStripMenuItem.Click
         zh_CN.init()
         language.ReloadLang()
     End Sub
 
-    Private Sub 中文繁体ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 中文繁体ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 中文繁体ToolStripMenuItem.Click
         zh_TW.init()
         language.ReloadLang()
     End Sub
 
-    Private Sub EnglishToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EnglishToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnglishToolStripMenuItem.Click
         en_US.init()
         language.ReloadLang()
     End Sub
 
-    Private Sub M7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub M7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M7.Click
         If DownloadMC.p(True, False) Then
             MsgBox(language.langMsg(44))
         Else

@@ -4,7 +4,22 @@ Namespace LanreTec
 Partial Class Frmmain
     Inherits System.Windows.Forms.Form
 
-    Private JavaList As List(Of BaseMain.JavaMap)
+    Private JavaList As New List(Of BaseMain.JavaMap)
+    ''' <summary>
+    ''' The version list of the Download tab: its parser, the root object and the versions array.
+    ''' </summary>
+    Private VersionList As New JSON
+    Private GameListArr As JSON.JSONArray
+    Private WriteOnly Property JSONStr As String
+        Set(value As String)
+            VersionList.JSONStr = value
+        End Set
+    End Property
+    Private ReadOnly Property q As JSON.JSONObject
+        Get
+            Return VersionList.JSONAry
+        End Get
+    End Property
     Private JavaIniting As Boolean
     Private SelectedIndex As Long
     Private CGCB As Boolean
@@ -164,14 +179,14 @@ Partial Class Frmmain
         LabSysInfo.Text = langUI(20).Replace("%1", GetWinVer()).Replace("%2", X.ToString).Replace("%3", Java.ToString).Replace("\n", vbCrLf)
     End Sub
 
-    Private Sub Frmmain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Frmmain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Settings must be saved before Kill, because Kill ends the process at once and nothing
         ' after it runs.
         Save_Setting()
         Process.GetCurrentProcess.Kill()
     End Sub
 
-    Private Sub Frmmain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Frmmain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Text = "LanreTec " + Application.ProductVersion.ToString + "  by ExampleAuthor"
         init()
         Show()
@@ -187,11 +202,11 @@ Partial Class Frmmain
         CGCB = False
     End Sub
 
-    Private Sub WinStateMax()
+    Private Sub WinStateMax() Handles Me.Max
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
     End Sub
 
-    Private Sub WinStateNomal()
+    Private Sub WinStateNomal() Handles Me.Nomal
         Me.WindowState = System.Windows.Forms.FormWindowState.Normal
     End Sub
 
@@ -310,7 +325,7 @@ Partial Class Frmmain
         Return ""
     End Function
 
-    Private Sub TextBox2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
         Label6.Text = Int(My.Computer.Info.AvailablePhysicalMemory / 1024 / 1024) & "MB"
         If Java.ToString = "X86" Then
             ' When only 32-bit Java is present, memory is capped at 1200 MB.
@@ -332,7 +347,7 @@ Partial Class Frmmain
         End If
     End Sub
 
-    Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
         SaveInfo.UserName = TextBox1.Text
     End Sub
 End Class

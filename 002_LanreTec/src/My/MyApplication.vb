@@ -92,7 +92,7 @@ Namespace My
                     End
                 End If
                 language.lang_init()
-                Init()
+                BaseMain.Init()
 
 
                 ' Only reached with at least one argument, so index 0 exists.
@@ -229,12 +229,12 @@ StartGame:
                         Case MC_info_.Legacy
                             Legacy.Launcher(ID, MC_pwd, returnLogin.UN, MC_str(0), returnLogin.SID, False)
                         Case MC_info_.V16
-                            Launcher.u(ID, MC_pwd, returnLogin.UN, MC_str(0), returnLogin.SID, returnLogin.OutInfo.Replace(vbCr, ""), Server, False, False)
+                            Launcher.Launcher(ID, MC_pwd, returnLogin.UN, MC_str(0), returnLogin.SID, returnLogin.OutInfo.Replace(vbCr, ""), Server, False, False)
                     End Select
                 End If
             Else
                 language.lang_init()
-                Init()
+                BaseMain.Init()
             End If
 ' Every path ends here, including after a launch, so the flags reset and the update check always
 ' run.
