@@ -1,0 +1,21 @@
+#!/bin/sh
+# Starts the launcher under Mono from a game folder (default: ./game beside this repository's
+# folders, made on first use with one new-style and one old-style version), with MONO_IOMAP=all,
+# a Chinese culture unless LANG names another, and under Xvfb when no DISPLAY is set.
+# Arguments are passed on to the launcher (e.g. "1.7.10*Steve*1024").
+set -e
+root=$(cd "$(dirname "$0")/.." && pwd)
+exe="$root/002_LanreTec/src/bin/Debug/net48/LanreTec.exe"
+game="${GAME_DIR:-$root/game}"
+[ -f "$exe" ] || dotnet build "$root/002_LanreTec/src/App.vbproj" >/dev/null
+if [ ! -d "$game/.minecraft" ]; then
+  mkdir -p "$game/.minecraft/versions/1.7.10" "$game/.minecraft/bin"
+  printf '{"id": "1.7.10", "type": "release", "mainClass": "net.minecraft.client.main.Main", "minecraftArguments": "--username ${auth_player_name} --version ${version_name}", "libraries": []}\n' \
+    > "$game/.minecraft/versions/1.7.10/1.7.10.json"
+  : > "$game/.minecraft/bin/minecraft.jar"
+fi
+case "${LANG:-C}" in C|C.*|POSIX) export LANG=zh_CN.UTF-8 ;; esac
+export MONO_IOMAP=all
+cd "$game"
+if [ -n "${DISPLAY:-}" ]; then exec mono "$exe" "$@"; fi
+exec xvfb-run -a -s "-screen 0 1024x768x24" mono "$exe" "$@"

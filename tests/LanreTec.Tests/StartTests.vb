@@ -1,0 +1,93 @@
+Imports System.Text
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The start path: language per culture, Traditional conversion, Scan_MC, settings.
+''' </summary>
+Public Class StartTests
+    ''' <summary>
+    ''' A game folder with one new-style and one old-style version, made the current directory.
+    ''' </summary>
+    Friend Shared Function NewGameFolder() As String
+        Dim Dir As String = Path.Combine(Path.GetTempPath(), "lanretec-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(Dir, ".minecraft", "versions", "1.7.10"))
+        Directory.CreateDirectory(Path.Combine(Dir, ".minecraft", "bin"))
+        File.WriteAllText(Path.Combine(Dir, ".minecraft", "versions", "1.7.10", "1.7.10.json"), "{""id"": ""1.7.10""}")
+        File.WriteAllText(Path.Combine(Dir, ".minecraft", "bin", "minecraft.jar"), "")
+        Environment.CurrentDirectory = Dir
+        Return Dir
+    End Function
+
+    ' The launcher's own default instance of the main window (My.Forms lives in its assembly).
+    Friend Shared Function Main() As Frmmain
+        Dim Project As Type = GetType(Frmmain).Assembly.GetType("My.MyProject")
+        Dim Forms = Project.GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Return Forms.GetType.GetProperty("Frmmain").GetValue(Forms)
+    End Function
+
+    <Theory>
+    <InlineData("zh-CN", "启动游戏", "启动")>
+    <InlineData("zh-TW", "啟動遊戲", "啟動")>
+    <InlineData("en-US", "Launch", "Launch")>
+    Public Sub LangInitChoosesTheCultureAndSetsCaptions(Culture As String, Tab As String, Button As String)
+        language.lang = Culture
+        language.lang_init()
+        Assert.Equal(Tab, language.langUI(2))
+        Assert.Equal(Tab, Main.TabPage1.Text)
+        Assert.Equal(Button, Main.Button1.Text)
+        Assert.Equal(6, Main.ListBox3.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub TraditionalConversionGoesBothWays()
+        Dim Text As String = "下载中心：版本信息"
+        Dim Conv As New language.S对照表
+        Conv.Convert(Text, VbStrConv.TraditionalChinese)
+        Assert.Equal("下載中心：版本信息", Text)
+        Conv.Convert(Text, VbStrConv.SimplifiedChinese)
+        Assert.Equal("下载中心：版本信息", Text)
+    End Sub
+
+    <Fact>
+    Public Sub ScanMCListsNewAndOldVersions()
+        NewGameFolder()
+        language.lang = "zh-CN"
+        language.lang_init()
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        Main.Scan_MC()
+        Assert.Equal({language.langMsg(8) & ".minecraft\bin", "1.7.10"}, Main.ListBox1.Items.Cast(Of String).ToArray)
+        Assert.Equal(BaseMain.MC_info_.old, BaseMain.MC_Info(0).Info)
+        Assert.Equal("1.7.10", BaseMain.MC_Info(1).Name)
+        Assert.True(File.Exists(".minecraft/launcher_profiles.json"))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsSurviveSaveAndLoad()
+        Dim Before As BaseMain._SaveInfo = BaseMain.SaveInfo
+        Try
+            BaseMain.Load_Setting()
+            BaseMain.SaveInfo.UserName = "Steve"
+            BaseMain.SaveInfo.Memory = "2048"
+            BaseMain.SaveInfo.JVM_Arguments = "-Xmn128m"
+            BaseMain.SaveInfo.VerSplit = True
+            BaseMain.SaveInfo.MsgID = 7
+            BaseMain.Save_Setting()
+            BaseMain.SaveInfo = New BaseMain._SaveInfo
+            BaseMain.Load_Setting()
+            Assert.Equal("Steve", BaseMain.SaveInfo.UserName)
+            Assert.Equal("2048", BaseMain.SaveInfo.Memory)
+            Assert.Equal("-Xmn128m", BaseMain.SaveInfo.JVM_Arguments)
+            Assert.True(BaseMain.SaveInfo.VerSplit)
+            Assert.Equal(7, BaseMain.SaveInfo.MsgID)
+            ' An empty name saves nothing.
+            BaseMain.SaveInfo.UserName = ""
+            BaseMain.SaveInfo.Memory = "512"
+            BaseMain.Save_Setting()
+            BaseMain.Load_Setting()
+            Assert.Equal("2048", BaseMain.SaveInfo.Memory)
+        Finally
+            BaseMain.SaveInfo = Before
+        End Try
+    End Sub
+End Class
