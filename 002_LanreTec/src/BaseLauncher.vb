@@ -1,4 +1,4 @@
-Option Compare Text
+﻿Option Compare Text
 Imports System.IO
 
 Namespace LanreTec
@@ -43,6 +43,10 @@ Module BaseLauncher
             End If
             .UseShellExecute = False
             If MaxWindow Then .Arguments &= " -fullscreen"
+            ' Mono starts no process in a working folder written with backslashes, and parses
+            ' Arguments as a POSIX shell does, where a backslash must be doubled to arrive.
+            .WorkingDirectory = My.MappedFileSystem.MapPath(.WorkingDirectory)
+            If IO.Path.DirectorySeparatorChar = "/"c Then .Arguments = .Arguments.Replace("\", "\\")
         End With
         Try
             tP.Start()

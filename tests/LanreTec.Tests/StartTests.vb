@@ -64,9 +64,9 @@ Public Class StartTests
 
     <Fact>
     Public Sub SettingsSurviveSaveAndLoad()
+        BaseMain.Load_Setting()
         Dim Before As BaseMain._SaveInfo = BaseMain.SaveInfo
         Try
-            BaseMain.Load_Setting()
             BaseMain.SaveInfo.UserName = "Steve"
             BaseMain.SaveInfo.Memory = "2048"
             BaseMain.SaveInfo.JVM_Arguments = "-Xmn128m"
@@ -88,6 +88,7 @@ Public Class StartTests
             Assert.Equal("2048", BaseMain.SaveInfo.Memory)
         Finally
             BaseMain.SaveInfo = Before
+            BaseMain.Save_Setting()
         End Try
     End Sub
 End Class
