@@ -1,0 +1,37 @@
+''' <summary>
+''' json_analyse on version files of each kind.
+''' </summary>
+Public Class LaunchTests
+    Const Parent As String = "{""id"": ""1.7.10"", ""type"": ""release"", ""assets"": ""1.7.10"", ""mainClass"": ""net.minecraft.client.main.Main"", ""minecraftArguments"": ""--username ${auth_player_name}"", " &
+        """libraries"": [{""name"": ""com.example:demo:1.0""}, {""name"": ""org.lwjgl.lwjgl:lwjgl-platform:2.9.1"", ""natives"": {""windows"": ""natives-windows""}, ""extract"": {""exclude"": [""META-INF/""]}}, " &
+        "{""name"": ""tv.twitch:twitch:5.16"", ""rules"": [{""action"": ""allow""}, {""action"": ""disallow"", ""os"": {""name"": ""linux""}}]}]}"
+
+    <Fact>
+    Public Sub AnalysesNewLegacyAndInheritingVersions()
+        StartTests.NewGameFolder()
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        Dim V = BaseJSON.json_analyse(Parent, "", False, True)
+        Assert.Equal(BaseMain.MC_info_.V16, V.Info)
+        Assert.Equal(3, V.libraries.Length)
+        Assert.True(V.libraries(1).Native.Is)
+        Assert.Equal("natives-windows", V.libraries(1).Native.windows)
+        Assert.Equal({"META-INF/"}, V.libraries(1).Native.exclude)
+        Assert.False(V.libraries(2).rules.action)
+        Assert.Equal("linux", V.libraries(2).rules.osname)
+        Assert.Equal("com\example\demo\1.0\demo-1.0.jar", BaseJSON.GetPath(V.libraries(0).Name))
+
+        Assert.Equal(BaseMain.MC_info_.Legacy, BaseJSON.json_analyse("{""id"": ""1.5"", ""processArguments"": ""legacy"", ""libraries"": []}", "", False, True).Info)
+        Assert.Equal(BaseMain.MC_info_.err, BaseJSON.json_analyse("{}", "", False, True).Info)
+
+        V.Name = "1.7.10"
+        V.JSONPath = ".minecraft\versions\1.7.10\1.7.10.json"
+        File.WriteAllText(".minecraft/versions/1.7.10/1.7.10.json", Parent)
+        BaseMain.MC_Info.Add(V)
+        Dim Child = BaseJSON.json_analyse("{""id"": ""1.7.10-Forge"", ""inheritsFrom"": ""1.7.10"", ""mainClass"": ""net.minecraft.launchwrapper.Launch"", ""libraries"": [{""name"": ""net.minecraftforge:forge:10.13""}]}", "", True, True)
+        Assert.Equal("net.minecraft.launchwrapper.Launch", Child.mainClass)
+        Assert.Equal("--username ${auth_player_name}", Child.minecraftArguments)
+        Assert.Equal("1.7.10", Child.jar)
+        Assert.Equal("1.7.10", Child.Assets)
+        Assert.Equal({"net.minecraftforge:forge:10.13", "com.example:demo:1.0", "org.lwjgl.lwjgl:lwjgl-platform:2.9.1", "tv.twitch:twitch:5.16"}, Child.libraries.Select(Function(L) L.Name).ToArray)
+    End Sub
+End Class
