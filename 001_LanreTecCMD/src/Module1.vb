@@ -250,6 +250,10 @@ SG:
             Else
                 .WorkingDirectory = mypath
             End If
+            ' Mono starts no process in a working folder written with backslashes, and parses
+            ' Arguments as a POSIX shell does, where a backslash must be doubled to arrive.
+            .WorkingDirectory = My.MappedFileSystem.MapPath(.WorkingDirectory)
+            If IO.Path.DirectorySeparatorChar = "/"c Then .Arguments = .Arguments.Replace("\", "\\")
         End With
         Try
             tp.Start()
