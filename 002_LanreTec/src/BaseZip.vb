@@ -182,8 +182,9 @@ Module BaseZip
         Try
             ' The added backslash stops "Native\ab" from matching "Native\abc". Any path error
             ' counts as outside.
-            Dim Root As String = IO.Path.GetFullPath(BaseDir).TrimEnd("\"c) & "\"
-            Dim Full As String = IO.Path.GetFullPath(Target)
+            ' Under Mono GetFullPath may give "/" separators; both sides are compared with "\".
+            Dim Root As String = IO.Path.GetFullPath(BaseDir).Replace("/", "\").TrimEnd("\"c) & "\"
+            Dim Full As String = IO.Path.GetFullPath(Target).Replace("/", "\")
             Return Full.StartsWith(Root, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             Return False

@@ -208,8 +208,9 @@ Public Class FrmDownLoad
             End
         End If
         ' Only a close by the user asks for confirmation. The worker ends the dialog by hiding it,
-        ' not closing it.
-        If e.CloseReason = CloseReason.UserClosing Then
+        ' not closing it. Mono reports the callers' Close of the hidden form as UserClosing too,
+        ' and the user can't close a hidden form.
+        If e.CloseReason = CloseReason.UserClosing AndAlso Visible Then
             If MsgBox(language.langMsg(17), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Abort()
             Else

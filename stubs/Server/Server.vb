@@ -62,6 +62,7 @@ Module Server
                     S = Ssl
                 End If
                 Dim Head = ReadLine(S).Split(" "c)
+                If Head.Length < 2 Then Exit Sub
                 Dim Headers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
                 Do
                     Dim H = ReadLine(S)

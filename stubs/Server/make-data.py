@@ -71,5 +71,6 @@ def text(name, lines):
 text("users.txt", ["Steve secret Steve -", "Alex secret Alex,Kai -", "Nobody secret - -", "Streamer secret Streamer twitch-token-1"])
 text("update.txt", ["9.0.1.0|1|1|http://main.raldalia.example:88/update/LanreTec.exe|New launcher 9.0.1"])
 text("info.txt", ["1|255,0,0|Welcome to LanreTec|http://main.raldalia.example:88/index.htm", "1|0,0,255|Feedback is on the update tab|http://main.raldalia.example:88/feedback.htm"])
-text("diagnosis.txt", ["OutOfMemoryError|The game ran out of memory: give it less or more memory in the settings.",
+text("diagnosis.txt", ["Could not find or load main class|The version's jar lacks its main class: download the version again.",
+                       "OutOfMemoryError|The game ran out of memory: give it less or more memory in the settings.",
                        "UnsatisfiedLinkError|The natives are missing: launch once more so that they are unpacked again."])

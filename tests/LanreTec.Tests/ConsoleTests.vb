@@ -24,7 +24,7 @@ Public Class ConsoleTests
         If Not P.WaitForExit(20000) Then P.Kill()
         Dim Log As String = Path.Combine(Game, IIf(Kind = "1", ".minecraft/bin/", ""), "java-standin.log")
         For i = 1 To 50
-            If File.Exists(Log) Then Return File.ReadAllText(Log)
+            If File.Exists(Log) AndAlso New FileInfo(Log).Length > 0 Then Return File.ReadAllText(Log)
             Threading.Thread.Sleep(100)
         Next
         Return ""

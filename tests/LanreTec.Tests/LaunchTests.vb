@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class LaunchTests
     Const Parent As String = "{""id"": ""1.7.10"", ""type"": ""release"", ""assets"": ""1.7.10"", ""mainClass"": ""net.minecraft.client.main.Main"", ""minecraftArguments"": ""--username ${auth_player_name}"", " &
-        """libraries"": [{""name"": ""com.example:demo:1.0""}, {""name"": ""org.lwjgl.lwjgl:lwjgl-platform:2.9.1"", ""natives"": {""windows"": ""natives-windows""}, ""extract"": {""exclude"": [""META-INF/""]}}, " &
+        """libraries"": [{""name"": ""com.example:demo:1.0""}, {""name"": ""org.lwjgl.lwjgl:lwjgl-platform:2.9.1"", ""natives"": {""linux"": ""natives-linux"", ""windows"": ""natives-windows""}, ""extract"": {""exclude"": [""META-INF/""]}}, " &
         "{""name"": ""tv.twitch:twitch:5.16"", ""rules"": [{""action"": ""allow""}, {""action"": ""disallow"", ""os"": {""name"": ""linux""}}]}]}"
 
     <Fact>
@@ -33,5 +33,23 @@ Public Class LaunchTests
         Assert.Equal("1.7.10", Child.jar)
         Assert.Equal("1.7.10", Child.Assets)
         Assert.Equal({"net.minecraftforge:forge:10.13", "com.example:demo:1.0", "org.lwjgl.lwjgl:lwjgl-platform:2.9.1", "tv.twitch:twitch:5.16"}, Child.libraries.Select(Function(L) L.Name).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub UnzipsNativesWithoutExcludedEntries()
+        Dim Game = StartTests.NewGameFolder()
+        Dim Jar = Path.Combine(Game, ".minecraft", "libraries", "org", "lwjgl", "lwjgl", "lwjgl-platform", "2.9.1", "lwjgl-platform-2.9.1-natives-windows.jar")
+        Directory.CreateDirectory(Path.GetDirectoryName(Jar))
+        Using Z = Compression.ZipFile.Open(Jar, Compression.ZipArchiveMode.Create)
+            For Each Name In {"lwjgl.dll", "META-INF/MANIFEST.MF"}
+                Using W As New StreamWriter(Z.CreateEntry(Name).Open())
+                    W.Write("native " & Name)
+                End Using
+            Next
+        End Using
+        Dim V = BaseJSON.json_analyse(Parent, "", False, True)
+        Assert.True(BaseZip.UnzipNatives(V))
+        Assert.Equal("native lwjgl.dll", File.ReadAllText(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "lwjgl.dll")))
+        Assert.False(Directory.Exists(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "META-INF")))
     End Sub
 End Class

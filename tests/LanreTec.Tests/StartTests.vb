@@ -19,8 +19,22 @@ Public Class StartTests
         Return Dir
     End Function
 
+    ''' <summary>
+    ''' Registers the Java stand-in (stubs/Java) as the game folder's Java, as the start script does.
+    ''' </summary>
+    Friend Shared Sub RegisterJava(Game As String)
+        Dim Bin As String = Path.Combine(Game, "jre", "bin")
+        Directory.CreateDirectory(Bin)
+        Dim Java As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "Java", "bin", "Debug", "net48", "javaw.exe"))
+        File.Copy(Java, Path.Combine(Bin, "javaw.exe"), True)
+        File.Copy(Java, Path.Combine(Bin, "java.exe"), True)
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\JavaSoft\Java Runtime Environment\1.8").SetValue("JavaHome", Path.Combine(Game, "jre"))
+    End Sub
+
     ' The launcher's own default instance of the main window (My.Forms lives in its assembly).
     Friend Shared Function Main() As Frmmain
+        ' As under Application.Run, so that a download window's worker ends its dialog.
+        If Not TypeOf Threading.SynchronizationContext.Current Is Windows.Forms.WindowsFormsSynchronizationContext Then Threading.SynchronizationContext.SetSynchronizationContext(New Windows.Forms.WindowsFormsSynchronizationContext)
         Dim Project As Type = GetType(Frmmain).Assembly.GetType("My.MyProject")
         Dim Forms = Project.GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
         Return Forms.GetType.GetProperty("Frmmain").GetValue(Forms)

@@ -208,7 +208,7 @@ Namespace My
                             returnLogin = yggdrasil.Login(MC_user, pwd, yggdrasil.yggdrasil_Type.twitch_Onley, "", "zh-cn")
                     End Select
                     If returnLogin.Suc = False Then
-                        If returnLogin.ErrInfo.Length Then
+                        If returnLogin.ErrInfo = "" Then
                             GoTo StartupDone
                         Else
                             MsgBox(returnLogin.ErrInfo)

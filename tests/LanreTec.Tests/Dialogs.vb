@@ -1,0 +1,62 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' Answers the dialogs a job opens on the test's thread, in the order they appear: a message box
+''' gets the button named by its answer ("" the first), LoginSelect the character of that index,
+''' FrmReg that e-mail address, Diagnosis is closed. Returns the message texts and form names seen.
+''' </summary>
+Friend Module Dialogs
+    Friend Function Answering(Work As Action, ParamArray Answers() As String) As List(Of String)
+        Dim Seen As New List(Of String), Done As Boolean = False, Handled As New HashSet(Of Form)
+        Dim Watch As New Threading.Thread(
+            Sub()
+                While Not Done
+                    Dim Open As Form() = {}
+                    Try
+                        Open = Application.OpenForms.Cast(Of Form).ToArray
+                    Catch ex As InvalidOperationException
+                    End Try
+                    For Each F As Form In Open
+                        If Handled.Contains(F) OrElse Not F.Visible OrElse Not F.Modal OrElse Not F.IsHandleCreated Then Continue For
+                        Dim Name As String = F.GetType.Name
+                        If Not {"MessageBoxForm", "Diagnosis", "LoginSelect", "FrmReg"}.Contains(Name) Then Continue For
+                        Handled.Add(F)
+                        Dim Answer As String = IIf(Seen.Count < Answers.Length, Answers(Math.Min(Seen.Count, Answers.Length - 1)), "")
+                        Dim Text As String = IIf(Name = "MessageBoxForm", F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F), Name)
+                        SyncLock Seen
+                            Seen.Add(Text)
+                        End SyncLock
+                        F.BeginInvoke(Sub() Act(F, Name, Answer))
+                    Next
+                    Threading.Thread.Sleep(100)
+                End While
+            End Sub)
+        Watch.Start()
+        Try
+            Work()
+        Finally
+            Done = True
+            Watch.Join()
+        End Try
+        Return Seen
+    End Function
+
+    Private Sub Act(F As Form, Name As String, Answer As String)
+        Select Case Name
+            Case "MessageBoxForm"
+                Dim Buttons As Button() = F.GetType.GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)
+                Dim Pick As Button = Buttons.FirstOrDefault(Function(B) B IsNot Nothing AndAlso B.Text = Answer)
+                If Pick Is Nothing Then Pick = Buttons.First(Function(B) B IsNot Nothing)
+                Pick.PerformClick()
+            Case "LoginSelect"
+                CType(F.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedIndex = Val(Answer)
+                CType(F.Controls.Find("Button1", True)(0), Button).PerformClick()
+            Case "FrmReg"
+                F.Controls.Find("TextBox3", True)(0).Text = Answer
+                CType(F.Controls.Find("Button1", True)(0), Button).PerformClick()
+            Case Else
+                F.Close()
+        End Select
+    End Sub
+End Module

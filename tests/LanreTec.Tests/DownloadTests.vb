@@ -1,0 +1,55 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' The download centre against the stand-in server: the version list, a version's download, the
+''' launch that fetches its libraries and assets, and the crash report of a failed start.
+''' </summary>
+Public Class DownloadTests
+    Private Shared Sub Invoke(Name As String, ParamArray Args() As Object)
+        GetType(Frmmain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(StartTests.Main, Args)
+    End Sub
+
+    <Fact>
+    Public Sub ListsDownloadsAndLaunchesAVersion()
+        Dim Game = StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init() : BaseDownload.Init()
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        Dim F = StartTests.Main()
+        ' The Download tab's list: Refresh_List, then DownLoadTimer hands the text to DownStrOK.
+        Invoke("Refresh_List")
+        For i = 1 To 100
+            If BaseMain.DownLoadState(1).Name = "Enabled" Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Invoke("DownStrOK", BaseMain.DownLoadState(1).Tag)
+        Assert.Equal({language.langUI(14) & ":1.8", language.langUI(11) & ":15w14a"}, F.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(N) N.Text).OrderBy(Function(T) T.Length).ToArray)
+        Assert.Equal({"1.8", "1.7.10"}, F.TreeView1.Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(N) N.Text).ToArray)
+        Assert.Equal("a1.0.4", F.TreeView1.Nodes(4).Nodes(0).Text)
+        Invoke("TreeView1_AfterSelect", F.TreeView1, New TreeViewEventArgs(F.TreeView1.Nodes(1).Nodes(0)))
+        Assert.True(F.Button2.Enabled)
+        Assert.Equal("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", F.TreeView1.Tag)
+
+        ' Download it; the main list then holds it.
+        F.Button2_Click(Nothing, Nothing)
+        Assert.True(File.Exists(Path.Combine(Game, ".minecraft", "versions", "1.8", "1.8.jar")))
+        Assert.Contains("1.8", F.ListBox1.Items.Cast(Of String))
+
+        ' Launch it offline with a broken main class, through the Java stand-in registered as Java:
+        ' libraries, natives and the asset index are fetched, the start fails, and the crash
+        ' report goes to the server, whose advice is shown.
+        StartTests.RegisterJava(Game)
+        File.WriteAllText(".minecraft/versions/1.8/1.8.json", File.ReadAllText(".minecraft/versions/1.8/1.8.json").Replace("net.minecraft.client.main.Main", "net.minecraft.Missing"))
+        F.Scan_MC()
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8")
+        F.TextBox1.Text = "Steve" : F.TextBox2.Text = "1024" : F.ListBox3.SelectedIndex = 0
+        Dim Seen = Dialogs.Answering(Sub() Invoke("Button1_Click", Nothing, EventArgs.Empty), "Yes")
+        Assert.Equal({language.langMsg(41).Replace("\n", vbNewLine), "The version's jar lacks its main class: download the version again."}, Seen)
+        Assert.True(File.Exists(".minecraft/libraries/com/example/demo/1.0/demo-1.0.jar"))
+        Assert.True(File.Exists(".minecraft/assets/indexes/1.8.json"))
+        Dim Natives = Directory.GetDirectories(".minecraft/Native").Single
+        Assert.True(File.Exists(Path.Combine(Natives, "lwjgl.dll")))
+        Assert.Contains("-Djava.library.path=.\Native\" & Path.GetFileName(Natives) & "\ -cp", File.ReadAllText(".minecraft/java-standin.log"))
+    End Sub
+End Class
