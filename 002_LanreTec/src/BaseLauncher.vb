@@ -54,6 +54,9 @@ Module BaseLauncher
             ' exits.
             If InStr(JavaCMD, "java.exe", CompareMethod.Text) > 0 Then
                 tP.WaitForExit()
+            ElseIf IO.Path.DirectorySeparatorChar = "/"c Then
+                ' Mono doesn't wait for input idle; a game that can't start has ended by then.
+                tP.WaitForExit(5000)
             Else
                 tP.WaitForInputIdle(10000)
             End If

@@ -22,8 +22,8 @@ Friend Module Dialogs
                         Dim Name As String = F.GetType.Name
                         If Not {"MessageBoxForm", "Diagnosis", "LoginSelect", "FrmReg"}.Contains(Name) Then Continue For
                         Handled.Add(F)
-                        Dim Answer As String = IIf(Seen.Count < Answers.Length, Answers(Math.Min(Seen.Count, Answers.Length - 1)), "")
-                        Dim Text As String = IIf(Name = "MessageBoxForm", F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F), Name)
+                        Dim Answer As String = If(Seen.Count < Answers.Length, Answers(Seen.Count), "")
+                        Dim Text As String = If(Name = "MessageBoxForm", F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F), Name)
                         SyncLock Seen
                             Seen.Add(Text)
                         End SyncLock
@@ -42,6 +42,10 @@ Friend Module Dialogs
         Return Seen
     End Function
 
+    Private Function Control(F As Form, Name As String) As Control
+        Return F.GetType.GetProperty(Name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)
+    End Function
+
     Private Sub Act(F As Form, Name As String, Answer As String)
         Select Case Name
             Case "MessageBoxForm"
@@ -50,11 +54,11 @@ Friend Module Dialogs
                 If Pick Is Nothing Then Pick = Buttons.First(Function(B) B IsNot Nothing)
                 Pick.PerformClick()
             Case "LoginSelect"
-                CType(F.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedIndex = Val(Answer)
-                CType(F.Controls.Find("Button1", True)(0), Button).PerformClick()
+                CType(Control(F, "ComboBox1"), ComboBox).SelectedIndex = Val(Answer)
+                CType(Control(F, "Button1"), Button).PerformClick()
             Case "FrmReg"
-                F.Controls.Find("TextBox3", True)(0).Text = Answer
-                CType(F.Controls.Find("Button1", True)(0), Button).PerformClick()
+                Control(F, "TextBox3").Text = Answer
+                CType(Control(F, "Button1"), Button).PerformClick()
             Case Else
                 F.Close()
         End Select

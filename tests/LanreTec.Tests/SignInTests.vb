@@ -1,0 +1,61 @@
+Imports System.Reflection
+
+''' <summary>
+''' Launches from the main window with each sign-in mode against the stand-in server. The version's
+''' main class is missing, so the Java stand-in records the command line and fails, and the launch
+''' ends in the crash diagnosis (declined) instead of ending the test process.
+''' </summary>
+Public Class SignInTests
+    Private Shared Function Launch(Mode As Integer, User As String, Password As String, ParamArray Answers() As String) As Tuple(Of List(Of String), String)
+        Dim Game = StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init() : BaseDownload.Init()
+        StartTests.RegisterJava(Game)
+        Dim F = StartTests.Main()
+        Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
+        File.WriteAllText(".minecraft/versions/1.8/1.8.json", File.ReadAllText(".minecraft/versions/1.8/1.8.json").Replace("net.minecraft.client.main.Main", "net.minecraft.Missing"))
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        F.Scan_MC()
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8")
+        F.TextBox1.Text = User : F.TextBox3.Text = Password : F.TextBox2.Text = "1024" : F.ListBox3.SelectedIndex = Mode
+        Dim Seen = Dialogs.Answering(Sub() GetType(Frmmain).GetMethod("Button1_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty}), Answers)
+        Return Tuple.Create(Seen, If(File.Exists(".minecraft/java-standin.log"), File.ReadAllText(".minecraft/java-standin.log"), ""))
+    End Function
+
+    Private Shared ReadOnly Declined As String() = {"No", ""}
+
+    <Fact>
+    Public Sub YggdrasilPutsTheProfileAndTokenIntoTheGameArguments()
+        Dim R = Launch(2, "Steve", "secret", Declined)
+        Assert.Matches("--username Steve .*--uuid [0-9a-f]{32} --accessToken [0-9a-f]{32} --userProperties \{\} --userType mojang", R.Item2)
+    End Sub
+
+    <Fact>
+    Public Sub YggdrasilRefusalsStopWithTheirMessage()
+        Dim Wrong = Launch(2, "Steve", "wrong").Item1
+        Assert.Equal({language.langNet(1) & "Invalid credentials. Invalid username or password."}, Wrong)
+        Dim NoProfile = Launch(2, "Nobody", "secret").Item1
+        Assert.Equal({language.langMsg(21).Replace("\n", vbCrLf)}, NoProfile)
+        Dim NoTwitch = Launch(5, "Steve", "secret", "No")
+        Assert.Equal({language.langNet(12).Replace("\n", vbCrLf)}, NoTwitch.Item1)
+        Assert.Equal("", NoTwitch.Item2)
+        Assert.Contains("--userProperties {twitch_access_token:[twitch-token-1]}", Launch(5, "Streamer", "secret", Declined).Item2)
+    End Sub
+
+    <Fact>
+    Public Sub BestLoginRegistersAnUnknownUserThenLaunchesWithItsAgent()
+        Dim Name As String = "New" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim R = Launch(3, Name, "pw", "new@example.org", "No", "")
+        Assert.Equal("FrmReg", R.Item1(0))
+        Assert.Matches("-cp \.\\libraries\\com\\raldalia\\auth\\1\.0\\auth-1\.0\.jar;.*--username " & Name & " .*--uuid [0-9a-f]{32} --accessToken [0-9a-f]{32}", R.Item2)
+        Dim Wrong = Launch(3, Name, "wrong").Item1
+        Assert.Equal({"密码错了！！"}, Wrong)
+    End Sub
+
+    <Fact>
+    Public Sub SkinmeLaunchesTheChosenCharacter()
+        Dim R = Launch(4, "Alex", "secret", "1", "No", "")
+        Assert.Equal("LoginSelect", R.Item1(0))
+        Assert.Contains("--username Kai ", R.Item2)
+    End Sub
+End Class
