@@ -1,5 +1,5 @@
 #!/bin/sh
-# Starts the stand-in server (stubs/Server) in the background unless it already runs: builds it,
+# Starts the stand-in server (stubs/Server) in the background, in place of one already running: builds it,
 # makes its data folder (stubs/Server/make-data.py) and a certificate authority trusted by Mono
 # with a certificate for the https hosts, and points the servers' host names at this machine in
 # /etc/hosts. Needs root (ports 8, 80, 88, 443 and /etc/hosts). The data folder is $SERVER_DATA
@@ -29,7 +29,7 @@ fi
 trust="${XDG_CONFIG_HOME:-$HOME/.config}/.mono/new-certs/Trust"
 mkdir -p "$trust"
 cp "$data/ca.pem" "$trust/$(openssl x509 -noout -subject_hash -in "$data/ca.pem").0"
-if ! python3 -c "import socket; socket.create_connection(('127.0.0.1', 88), 1)" 2>/dev/null; then
-  nohup mono "$exe" "$data" > "$data/server.log" 2>&1 &
-  for i in $(seq 50); do grep -q "ready" "$data/server.log" 2>/dev/null && break; sleep 0.2; done
-fi
+# One stand-in server per machine: the one running (perhaps another folder's) makes way.
+pkill -f standin-server.exe && sleep 0.5 || true
+nohup mono "$exe" "$data" > "$data/server.log" 2>&1 &
+for i in $(seq 50); do grep -q "ready" "$data/server.log" 2>/dev/null && break; sleep 0.2; done

@@ -12,7 +12,7 @@ Module LegacyAuthenticationService
         Dim line() = res.Split(":")
 
         If line.Length <> 5 Then
-            rt.ErrInfo = language.langNet1 & vbCrLf & res
+            rt.ErrInfo = language.langNet(1) & vbCrLf & res
             Return rt
         End If
 
