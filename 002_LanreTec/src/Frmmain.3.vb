@@ -273,7 +273,7 @@ Partial Class Frmmain
                     With mc.StartInfo
                         .WorkingDirectory = My.Computer.FileSystem.CurrentDirectory
                         .Arguments = "update"
-                        .FileName = ".\.minecraft\temp\MCBN\LanreTec.exe"
+                        .FileName = My.MappedFileSystem.MapPath(".\.minecraft\temp\MCBN\LanreTec.exe")
                     End With
                     mc.Start()
                     Process.GetCurrentProcess.Kill()
@@ -291,7 +291,7 @@ Partial Class Frmmain
                         With mc.StartInfo
                             .WorkingDirectory = My.Computer.FileSystem.CurrentDirectory
                             .Arguments = "update"
-                            .FileName = ".\.minecraft\temp\MCBN\Update\LanreTec.exe"
+                            .FileName = My.MappedFileSystem.MapPath(".\.minecraft\temp\MCBN\Update\LanreTec.exe")
                         End With
                         mc.Start()
                         Process.GetCurrentProcess.Kill()

@@ -306,7 +306,7 @@ ReloadAddons:
                         InfoDown = New FrmDownLoad(downloadQueue, .msg, Nothing, Nothing)
                         InfoDown.Start()
                         If InfoDown.Suc Then
-                            Process.Start(".\.minecraft\temp\info.exe")
+                            Process.Start(My.MappedFileSystem.MapPath(".\.minecraft\temp\info.exe"))
                         End If
                     Case _info._type.web
                         Process.Start(.url)

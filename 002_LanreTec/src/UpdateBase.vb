@@ -146,22 +146,24 @@ Module UpdateBase
                                             BaseMain.UpdateInfo.UpdateChange = True
                                             Exit Sub
                                         End If
-                                        Dim a As Long = -1
+                                        ' o is where the offer being read starts.
+                                        Dim a As Long = -1, o As Long = 0
                                         ReDim BaseMain.UpdateInfo.UpdateInfo(0)
                                         Do
                                             a += 1
                                             ReDim Preserve BaseMain.UpdateInfo.UpdateInfo(a)
                                             Try
                                                 With BaseMain.UpdateInfo.UpdateInfo(a)
-                                                    .NewVersion = bs(0) + bs(1) * 256 & "." & bs(2) + bs(3) * 256 & "." & bs(4) + bs(5) * 256 & "." & bs(6) + bs(7) * 256
-                                                    .VersionType = bs(8)
-                                                    .Message = BaseMain.CO.GetString(bs, 10, bs(9))
-                                                    tmp = bs(9) + 10
+                                                    .NewVersion = bs(o) + bs(o + 1) * 256 & "." & bs(o + 2) + bs(o + 3) * 256 & "." & bs(o + 4) + bs(o + 5) * 256 & "." & bs(o + 6) + bs(o + 7) * 256
+                                                    .VersionType = bs(o + 8)
+                                                    .Message = BaseMain.CO.GetString(bs, o + 10, bs(o + 9))
+                                                    tmp = o + bs(o + 9) + 10
                                                     .FileType = bs(tmp)
                                                     tmp += 1
                                                     .FileUrl = BaseMain.CO.GetString(bs, tmp + 1, bs(tmp))
                                                     tmp += bs(tmp) + 1
                                                     If bs.Length = tmp Then Exit Do
+                                                    o = tmp
                                                 End With
                                             Catch ex As Exception
                                                 BaseMain.UpdateInfo.Suc = 255

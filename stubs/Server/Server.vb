@@ -291,20 +291,22 @@ Module Server
             Return Out.ToArray
         End If
         ' An update request: head, then the version, language, system and bitness, each length-prefixed.
-        ' The answer is the newest offer of update.txt ("version|type|file type|url|text") above the sender's
-        ' version, or 0 for none.
+        ' The answer is every offer of update.txt ("version|type|file type|url|text") above the sender's
+        ' version, newest first, or 0 for none.
         Dim Current = New Version(Encoding.UTF8.GetString(Req, 9, Req(8)))
-        Dim Offer = File.ReadAllLines(Path.Combine(Data, "update.txt")).Where(Function(L) L.Contains("|")).Select(Function(L) L.Split("|"c)).
-            Where(Function(F) New Version(F(0)) > Current).OrderByDescending(Function(F) New Version(F(0))).FirstOrDefault
-        If Offer Is Nothing Then Return {0}
-        Dim V = New Version(Offer(0))
-        For Each Part In {V.Major, V.Minor, V.Build, V.Revision}
-            Out.Write(BitConverter.GetBytes(CUShort(Part)), 0, 2)
+        Dim Offers = File.ReadAllLines(Path.Combine(Data, "update.txt")).Where(Function(L) L.Contains("|")).Select(Function(L) L.Split("|"c)).
+            Where(Function(F) New Version(F(0)) > Current).OrderByDescending(Function(F) New Version(F(0))).ToArray
+        If Offers.Length = 0 Then Return {0}
+        For Each Offer In Offers
+            Dim V = New Version(Offer(0))
+            For Each Part In {V.Major, V.Minor, V.Build, V.Revision}
+                Out.Write(BitConverter.GetBytes(CUShort(Part)), 0, 2)
+            Next
+            Out.WriteByte(CByte(Offer(1)))
+            Put(Out, Offer(4))
+            Out.WriteByte(CByte(Offer(2)))
+            Put(Out, Offer(3))
         Next
-        Out.WriteByte(CByte(Offer(1)))
-        Put(Out, Offer(4))
-        Out.WriteByte(CByte(Offer(2)))
-        Put(Out, Offer(3))
         Return Out.ToArray
     End Function
 

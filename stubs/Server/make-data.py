@@ -69,7 +69,11 @@ put("status.launcher.example/IsOnline.txt", "1")
 def text(name, lines):
     with open(os.path.join(data, name), "w", encoding="utf-8") as f: f.write("\n".join(lines) + "\n")
 text("users.txt", ["Steve secret Steve -", "Alex secret Alex,Kai -", "Nobody secret - -", "Streamer secret Streamer twitch-token-1"])
-text("update.txt", ["9.0.1.0|1|1|http://main.raldalia.example:88/update/LanreTec.exe|New launcher 9.0.1"])
+# Offers: version|type (128 and up: alpha)|file type (0 web page, 1 zip, 2 exe)|url|text.
+text("update.txt", ["9.0.1.0|0|1|http://main.raldalia.example:88/update/Update.zip|New launcher 9.0.1",
+                    "9.0.0.5|128|0|http://main.raldalia.example:88/update/notes.htm|Alpha 9.0.0.5: see the notes",
+                    "0.9.0.0|0|2|http://main.raldalia.example:88/update/LanreTec.exe|Older than any build"])
+put("main.raldalia.example/update/notes.htm", "<html><body>Notes of 9.0.0.5</body></html>")
 text("info.txt", ["1|255,0,0|Welcome to LanreTec|http://main.raldalia.example:88/index.htm", "1|0,0,255|Feedback is on the update tab|http://main.raldalia.example:88/feedback.htm"])
 text("diagnosis.txt", ["Could not find or load main class|The version's jar lacks its main class: download the version again.",
                        "OutOfMemoryError|The game ran out of memory: give it less or more memory in the settings.",

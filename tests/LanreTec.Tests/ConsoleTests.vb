@@ -4,7 +4,7 @@
 ''' the Java stand-in.
 ''' </summary>
 Public Class ConsoleTests
-    Private Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", ".."))
+    Friend Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", ".."))
 
     ''' <summary>Runs the copy and returns the Java stand-in's log of the game it started, "" for none.</summary>
     Private Shared Function Run(Kind As String, Input As String, ParamArray Fields() As String) As String

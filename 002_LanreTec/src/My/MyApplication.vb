@@ -50,8 +50,11 @@ Namespace My
                     ' ".\LanreTec.exe" is the installed copy. For example,
                     ' "D:\G\.minecraft\temp\MCBN\Update\LanreTec.exe" checks
                     ' "D:\G\LanreTec.exe" and sets the directory to "D:\G".
-                    If My.Computer.FileSystem.FileExists(Diagnostics.Process.GetCurrentProcess.MainModule.FileName.Replace("\.minecraft\temp\MCBN\Update", "")) Then
-                        My.Computer.FileSystem.CurrentDirectory = Diagnostics.Process.GetCurrentProcess.MainModule.FileName.Replace("\.minecraft\temp\MCBN\Update\LanreTec.exe", "")
+                    ' Under Mono the main module is the runtime and paths use "/": the path of the
+                    ' program itself is taken in the Windows form, and mapped where it is used.
+                    Dim Self As String = System.Windows.Forms.Application.ExecutablePath.Replace("/", "\")
+                    If My.Computer.FileSystem.FileExists(Self.Replace("\.minecraft\temp\MCBN\Update", "")) Then
+                        My.Computer.FileSystem.CurrentDirectory = My.MappedFileSystem.MapPath(Self.Replace("\.minecraft\temp\MCBN\Update\LanreTec.exe", ""))
                     End If
                     If My.Computer.FileSystem.FileExists(".\LanreTec.exe") Then
                         Try
@@ -81,12 +84,12 @@ Namespace My
                     End If
                     ' Copy the running new build over the old one, start that copy with
                     ' "updatesuc" and End this one so the update folder is no longer in use.
-                    My.Computer.FileSystem.CopyFile(System.Diagnostics.Process.GetCurrentProcess.MainModule.FileName, ".\LanreTec.exe")
+                    My.Computer.FileSystem.CopyFile(My.MappedFileSystem.MapPath(Self), ".\LanreTec.exe")
                     Dim P As New Process
                     With P.StartInfo
                         .WorkingDirectory = My.Computer.FileSystem.CurrentDirectory
                         .Arguments = "updatesuc"
-                        .FileName = ".\LanreTec.exe"
+                        .FileName = My.MappedFileSystem.MapPath(".\LanreTec.exe")
                     End With
                     P.Start()
                     End
