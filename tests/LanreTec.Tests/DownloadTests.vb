@@ -51,5 +51,13 @@ Public Class DownloadTests
         Dim Natives = Directory.GetDirectories(".minecraft/Native").Single
         Assert.True(File.Exists(Path.Combine(Natives, "lwjgl.dll")))
         Assert.Contains("-Djava.library.path=.\Native\" & Path.GetFileName(Natives) & "\ -cp", File.ReadAllText(".minecraft/java-standin.log"))
+
+        ' Menu M2 fetches the index again (langMsg(49) answered Yes) and its objects, here from the
+        ' BMCLAPI mirror.
+        BaseDownload.BMCL()
+        Seen = Dialogs.Answering(Sub() Invoke("获取资源文件ToolStripMenuItem_Click", Nothing, EventArgs.Empty), "Yes")
+        BaseDownload.Init()
+        Assert.Equal({language.langMsg(49)}, Seen)
+        Assert.Equal(3, Directory.GetFiles(".minecraft/assets/objects", "*", SearchOption.AllDirectories).Length)
     End Sub
 End Class
