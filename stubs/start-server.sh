@@ -30,6 +30,10 @@ fi
 launcher="$root/002_LanreTec/src/bin/Debug/net48/LanreTec.exe"
 [ -f "$launcher" ] && python3 -c "import sys, zipfile; zipfile.ZipFile(sys.argv[1], 'w', zipfile.ZIP_DEFLATED).write(sys.argv[2], 'LanreTec.exe')" \
   "$data/www/main.raldalia.example/update/Update.zip" "$launcher"
+# The Java installer offered by javadl.sun.com is the Java stand-in, which installs itself.
+java="$root/stubs/Java/bin/Debug/net48/javaw.exe"
+[ -f "$java" ] || dotnet build "$root/stubs/Java/Java.vbproj" >/dev/null
+mkdir -p "$data/www/javadl.sun.com/webapps/download" && cp "$java" "$data/www/javadl.sun.com/webapps/download/AutoDL"
 trust="${XDG_CONFIG_HOME:-$HOME/.config}/.mono/new-certs/Trust"
 mkdir -p "$trust"
 cp "$data/ca.pem" "$trust/$(openssl x509 -noout -subject_hash -in "$data/ca.pem").0"

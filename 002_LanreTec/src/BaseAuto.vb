@@ -38,9 +38,9 @@ Friend Module BaseAuto
             Then My.Computer.FileSystem.DeleteFile(".minecraft\temp\1.log")
 
         With p.StartInfo
-            .Arguments = "/s /l .minecraft\temp\1.log"
+            .Arguments = "/s /l " & My.MappedFileSystem.MapPath(".minecraft\temp\1.log")
             .CreateNoWindow = True
-            .FileName = ".minecraft\temp\java7setup.exe"
+            .FileName = My.MappedFileSystem.MapPath(".minecraft\temp\java7setup.exe")
             .Verb = "runas"
         End With
         Try

@@ -63,7 +63,7 @@ Partial Class Frmmain
 
         End If
         Dim editor As New Process
-        editor.StartInfo.Arguments = ".\.minecraft\versions\" & SelVersion & "\MCBN.ini"
+        editor.StartInfo.Arguments = My.MappedFileSystem.MapPath(".\.minecraft\versions\" & SelVersion & "\MCBN.ini")
         editor.StartInfo.FileName = "notepad.exe"
         editor.Start()
         editor.WaitForExit()

@@ -33,6 +33,8 @@ Public Class WshShortcut
     Public WindowStyle As Integer = 1
 
     Public Sub Save()
+        ' A Windows desktop always exists; here its folder may not yet.
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(FullName))
         IO.File.WriteAllLines(FullName, {"TargetPath=" & TargetPath, "Arguments=" & Arguments, "WorkingDirectory=" & WorkingDirectory, "IconLocation=" & IconLocation, "WindowStyle=" & WindowStyle})
     End Sub
 End Class

@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Answers the dialogs a job opens on the test's thread, in the order they appear: a message box
 ''' gets the button named by its answer ("" the first), LoginSelect the character of that index,
-''' FrmReg that e-mail address, Diagnosis is closed. Returns the message texts and form names seen.
+''' FrmReg that e-mail address, an input box that text, Diagnosis is closed. Returns the message texts and form names seen.
 ''' </summary>
 Friend Module Dialogs
     Friend Function Answering(Work As Action, ParamArray Answers() As String) As List(Of String)
@@ -20,7 +20,7 @@ Friend Module Dialogs
                     For Each F As Form In Open
                         If Handled.Contains(F) OrElse Not F.Visible OrElse Not F.Modal OrElse Not F.IsHandleCreated Then Continue For
                         Dim Name As String = F.GetType.Name
-                        If Not {"MessageBoxForm", "Diagnosis", "LoginSelect", "FrmReg"}.Contains(Name) Then Continue For
+                        If Not {"MessageBoxForm", "Diagnosis", "LoginSelect", "FrmReg", "Form"}.Contains(Name) Then Continue For
                         Handled.Add(F)
                         Dim Answer As String = If(Seen.Count < Answers.Length, Answers(Seen.Count), "")
                         Dim Text As String = If(Name = "MessageBoxForm", F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F), Name)
@@ -59,6 +59,10 @@ Friend Module Dialogs
             Case "FrmReg"
                 Control(F, "TextBox3").Text = Answer
                 CType(Control(F, "Button1"), Button).PerformClick()
+            Case "Form"
+                ' An input box: its text box gets the answer, then OK.
+                F.Controls.OfType(Of TextBox).First.Text = Answer
+                F.Controls.OfType(Of Button).First(Function(B) B.Text = "OK").PerformClick()
             Case Else
                 F.Close()
         End Select

@@ -1,0 +1,83 @@
+Imports System.Reflection
+
+''' <summary>
+''' Settings, the version menu, the quick-start shortcut and the Java install of the main window.
+''' </summary>
+Public Class SettingsTests
+    Private Shared Function Prepared() As Frmmain
+        StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init()
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        Dim F = StartTests.Main()
+        F.Scan_MC()
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.7.10")
+        BaseMain.SelVersion = "1.7.10"
+        Return F
+    End Function
+
+    Private Shared Function Menu(F As Frmmain, Handler As String, ParamArray Answers() As String) As List(Of String)
+        Return Dialogs.Answering(Sub() GetType(Frmmain).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty}), Answers)
+    End Function
+
+    <Fact>
+    Public Sub MemoryIsCappedByFreeMemoryAndBy32BitJava()
+        Dim F = Prepared()
+        F.TextBox2.Text = "99999999"
+        Assert.Equal(CStr(Val(F.Label6.Text) - 10), F.TextBox2.Text)
+        Dim Saved = BaseMain.Java
+        Try
+            BaseMain.Java = New BaseMain._JavaState(False, {New BaseMain._JavaInfo("/jre/bin/javaw.exe", "1.8")})
+            F.TextBox2.Text = "1500"
+            Assert.Equal("1200", F.TextBox2.Text)
+        Finally
+            BaseMain.Java = Saved
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VersionMenuEditsRenamesAndDeletesAVersion()
+        Dim F = Prepared()
+        ' M4: MCBN.ini, edited in the notepad stand-in, gives the version its Java arguments.
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(ConsoleTests.Root, "stubs", "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("STANDIN_NOTEPAD_TEXT", "-Xmn128m")
+        Menu(F, "懒人包设定ToolStripMenuItem_Click")
+        Assert.Equal("-Xmn128m", BaseMain.MC_Info(F.ListBox1.Items.IndexOf("1.7.10")).Args)
+        ' M1: the mods folder is made.
+        Dim Seen = Menu(F, "进入ModsToolStripMenuItem_Click")
+        Assert.True(Directory.Exists(".minecraft/versions/1.7.10/mods"))
+        Assert.Equal(language.langMsg(62).Replace("\n", ""), Seen(0))
+        ' M5: json, folder and list take the new name.
+        Menu(F, "重命名版本ToolStripMenuItem_Click", "Mine")
+        Assert.True(File.Exists(".minecraft/versions/Mine/Mine.json"))
+        Assert.False(Directory.Exists(".minecraft/versions/1.7.10"))
+        Assert.Contains("Mine", F.ListBox1.Items.Cast(Of String))
+        ' M0: deleted after the question.
+        BaseMain.SelVersion = "Mine"
+        Menu(F, "删除此版本ToolStripMenuItem_Click", "Yes")
+        Assert.False(Directory.Exists(".minecraft/versions/Mine"))
+        Assert.DoesNotContain("Mine", F.ListBox1.Items.Cast(Of String))
+    End Sub
+
+    <Fact>
+    Public Sub QuickStartStoresTheCommandLineLaunch()
+        Dim F = Prepared()
+        F.TextBox4.Text = "-Xmn64m"
+        Dialogs.Answering(Sub() BuildEXE.BuildPWD(F.ListBox1.SelectedIndex, "Steve", "1.7.10", "1024"), "No")
+        Assert.Contains("a.run(""LanreTec.exe 1.7.10*Steve*1024*-Xmn64m"")", File.ReadAllText("minecraft 1.7.10.vbe", Text.Encoding.Unicode))
+        Dim Link As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), "minecraft 1.7.10.lnk")
+        Dialogs.Answering(Sub() BuildEXE.BuildPWD(F.ListBox1.SelectedIndex, "Steve", "1.7.10", "1024", 2, "secret"), "Yes")
+        Assert.Contains("Arguments=1.7.10*Steve*1024*2*secret*-Xmn64m", File.ReadAllText(Link))
+        File.Delete(Link)
+    End Sub
+
+    <Fact>
+    Public Sub JavaInstallRegistersTheDownloadedJava()
+        Prepared()
+        Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\JavaSoft\Java Runtime Environment", False)
+        Dim Seen = Dialogs.Answering(Sub() BaseMain.CheckJava(), "Yes", "")
+        Assert.Equal({language.langMsg(12), language.langMsg(38)}, Seen)
+        Assert.EndsWith("bin\javaw.exe", BaseMain.Java.DefaultJavaw)
+        Assert.Contains("Java 1.8 installed", File.ReadAllText(".minecraft/temp/1.log"))
+    End Sub
+End Class
