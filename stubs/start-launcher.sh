@@ -11,7 +11,7 @@ game="${GAME_DIR:-$root/game}"
 [ -f "$exe" ] || dotnet build "$root/002_LanreTec/src/App.vbproj" >/dev/null
 . "$root/stubs/make-game.sh"
 case "${LANG:-C}" in C|C.*|POSIX) export LANG=zh_CN.UTF-8 ;; esac
-export MONO_IOMAP=all PATH="$root/stubs/bin:$PATH"
+export MONO_IOMAP=all PATH="$root/stubs/path:$PATH"
 cd "$game"
 if [ -n "${DISPLAY:-}" ]; then exec mono "$exe" "$@"; fi
 exec xvfb-run -a -s "-screen 0 1024x768x24" mono "$exe" "$@"

@@ -31,11 +31,11 @@ Public Class Addon
         Select Case LoginType
             Case LoginType.Legacy
                 MsgBox(language.langMsg(64))
-                buf = LanreTec.yggdrasil.Login(UserName, Password, CInt(""), "", "zh-cn")
+                buf = LanreTec.yggdrasil.Login(UserName, Password, yggdrasil.yggdrasil_Type.Normal, "", "zh-cn")
             Case LoginType.Skinme
                 buf = LanreTec.skinme.Login(UserName, Password)
             Case LoginType.Yggdrasil
-                buf = LanreTec.yggdrasil.Login(UserName, Password, CInt(""), "", "zh-cn")
+                buf = LanreTec.yggdrasil.Login(UserName, Password, yggdrasil.yggdrasil_Type.Normal, "", "zh-cn")
             Case LoginType.MCBNLogin
                 buf = LanreTec.MCBNLogin.Login(UserName, Password)
         End Select

@@ -195,6 +195,7 @@ Partial Class Frmmain
         ToolStripProgressBar1.Visible = False
         Sysinfo_Init()
         AddonBase.Init()
+        TimerAddon.Enabled = True
         LabelInfo.BackColor = Color.FromArgb(0, &HFF, &HFF, &HFF)
         TimerUpdateGet.Enabled = True
         TimerMsg.Enabled = True

@@ -39,7 +39,7 @@ Public Class SettingsTests
     Public Sub VersionMenuEditsRenamesAndDeletesAVersion()
         Dim F = Prepared()
         ' M4: MCBN.ini, edited in the notepad stand-in, gives the version its Java arguments.
-        Environment.SetEnvironmentVariable("PATH", Path.Combine(ConsoleTests.Root, "stubs", "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(ConsoleTests.Root, "stubs", "path") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Environment.SetEnvironmentVariable("STANDIN_NOTEPAD_TEXT", "-Xmn128m")
         Menu(F, "懒人包设定ToolStripMenuItem_Click")
         Assert.Equal("-Xmn128m", BaseMain.MC_Info(F.ListBox1.Items.IndexOf("1.7.10")).Args)

@@ -1,0 +1,65 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' Add-ons: the example add-on (examples/ExampleAddon) loaded by AddonBase from .\Addon\, run,
+''' deleted; and the Addon facade's sign-in.
+''' </summary>
+Public Class AddonTests
+    Private Shared Sub Invoke(Name As String)
+        GetType(Frmmain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(StartTests.Main, {StartTests.Main.Button16, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub LoadsRunsAndDeletesTheExampleAddon()
+        Dim Game = StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init()
+        Using Jar = Compression.ZipFile.Open(Path.Combine(Game, ".minecraft", "versions", "1.7.10", "1.7.10.jar"), Compression.ZipArchiveMode.Create)
+            Using W As New StreamWriter(Jar.CreateEntry("net/minecraft/client/main/Main.class").Open())
+                W.Write("stand-in class")
+            End Using
+        End Using
+        Directory.CreateDirectory(Path.Combine(Game, "Addon", "Update"))
+        File.Copy(Path.Combine(ConsoleTests.Root, "examples", "ExampleAddon", "bin", "Debug", "net48", "ExampleAddon.dll"), Path.Combine(Game, "Addon", "Update", "ExampleAddon.dll"))
+        Dim F = StartTests.Main()
+        Dim MenuItems = F.ContextMenuStrip1.Items.Count, Tabs = F.TabAddon_main.TabPages.Count
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        F.Scan_MC()
+        AddonBase.Init()
+        ' Moved in from Update, then its Init directives: a menu item, a tab, the info.
+        Assert.True(File.Exists(Path.Combine(Game, "Addon", "ExampleAddon.dll")))
+        Assert.Equal(0, AddonBase.Addons.Count)
+        Assert.Equal("Example rescan", F.ContextMenuStrip1.Items(MenuItems).Text)
+        Assert.Equal("Example", F.TabAddon_main.TabPages(Tabs).Text)
+        F.FreshAddons()
+        F.ListBox5.SelectedIndex = 0
+        Assert.Contains("Unpacks the selected version's jar", F.LabAddonInfo.Text)
+        Assert.True(F.Button17.Enabled)
+        ' Button17 runs its sub, which goes through the facade: the jar is unpacked and a rescan
+        ' queued for TimerAddon.
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.7.10")
+        AddonBase.Addon_CMD.Clear()
+        Dim Seen = Dialogs.Answering(Sub() Invoke("Button17_Click"))
+        Assert.Equal({"1.7.10: 1 keys, jar unpacked"}, Seen)
+        Assert.True(Directory.Exists(Path.Combine(Game, ".minecraft", "versions", "1.7.10", "example-unpacked")))
+        Assert.Equal({"scan_mc"}, AddonBase.Addon_CMD.ToArray)
+        ' Button16 deletes it; the reload takes its menu item and tab away.
+        Seen = Dialogs.Answering(Sub() Invoke("Button16_Click"), "Yes")
+        Assert.Single(Seen)
+        Assert.False(File.Exists(Path.Combine(Game, "Addon", "ExampleAddon.dll")))
+        Assert.Equal(-1, AddonBase.Addons.Count)
+        Assert.Equal(MenuItems, F.ContextMenuStrip1.Items.Count)
+        Assert.Equal(Tabs, F.TabAddon_main.TabPages.Count)
+        Assert.Empty(F.ListBox5.Items)
+    End Sub
+
+    <Fact>
+    Public Sub FacadeSignsInWithYggdrasil()
+        language.lang = "zh-CN" : language.lang_init()
+        Dim Info = New Addon().Login(Addon.LoginType.Yggdrasil, "Steve", "secret")
+        Assert.True(Info.Suc)
+        Assert.Equal("Steve", Info.UN)
+        Assert.Matches("^token:[0-9a-f]{32}:[0-9a-f]{32}$", Info.SID)
+    End Sub
+End Class
