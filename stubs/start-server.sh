@@ -12,8 +12,8 @@ exe="$root/stubs/Server/bin/Debug/net48/standin-server.exe"
 hosts="launchermeta.mojang.com s3.amazonaws.com libraries.minecraft.net resources.download.minecraft.net
  bmclapi2.bangbang93.com files.minecraftforge.net www.minelogin.cc login.minecraft.net www.skinme.cc
  authserver.mojang.com auth.launcher.example main.raldalia.example update1.launcher.example
- update2.launcher.example update3.launcher.example status.launcher.example javadl.sun.com"
-grep -q "stand-in servers" /etc/hosts || echo "127.0.0.1 $(echo $hosts) # stand-in servers" >> /etc/hosts
+ update2.launcher.example update3.launcher.example status.launcher.example javadl.sun.com optifine.net"
+grep -q "optifine.net # stand-in servers" /etc/hosts || echo "127.0.0.1 $(echo $hosts) # stand-in servers" >> /etc/hosts
 if [ ! -f "$data/server.pfx" ]; then
   mkdir -p "$data" && cd "$data"
   python3 "$root/stubs/Server/make-data.py" "$data"

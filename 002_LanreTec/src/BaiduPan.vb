@@ -15,7 +15,7 @@ Module BaiduPan
                     With Process.StartInfo
                         .WorkingDirectory = My.Computer.FileSystem.CurrentDirectory
                         .Arguments = "update"
-                        .FileName = ".\.minecraft\temp\MCBN\Update\LanreTec.exe"
+                        .FileName = My.MappedFileSystem.MapPath(".\.minecraft\temp\MCBN\Update\LanreTec.exe")
                     End With
                     Process.Start()
                     Process.GetCurrentProcess.Kill()

@@ -97,6 +97,7 @@ Module Server
                         For i = 0 To Mirror.GetUpperBound(0)
                             If Name.StartsWith(Mirror(i, 0)) Then Name = Mirror(i, 1) & Name.Substring(Mirror(i, 0).Length)
                         Next
+                        If Name.EndsWith("/") Then Name &= "index.html"
                         Dim Local = Path.Combine(Data, "www", Name)
                         If File.Exists(Local) Then
                             Answer = File.ReadAllBytes(Local)

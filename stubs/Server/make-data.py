@@ -66,6 +66,40 @@ put("launchermeta.mojang.com/mc/game/version_manifest.json", json.dumps(manifest
 put("main.raldalia.example/com/raldalia/auth/1.0/auth-1.0.jar", jar("com/raldalia/auth/Agent.class"))
 put("status.launcher.example/IsOnline.txt", "1")
 
+# The Forge site: an index with the version menu, a page per Minecraft version with installer
+# links, and the installers (install_profile.json and the universal jar) on its maven.
+maven = "http://files.minecraftforge.net/maven/net/minecraftforge/forge/"
+pad = "<!--" + "-" * 140 + "-->"
+def installer_link(full):
+    return ('<tr><td>%s</td><td><a href="http://adfoc.us/serve/sitelinks/?id=1&url=%s%s/forge-%s-installer.jar">'
+            '<i class="fa fa-save classifier-installer"></i></a></td></tr>%s' % (full, maven, full, full, pad))
+forge = {"1.8": "11.14.3.1450", "1.7.10": "10.13.4.1448"}
+put("libraries.minecraft.net/net/minecraft/launchwrapper/1.12/launchwrapper-1.12.jar", jar("net/minecraft/launchwrapper/Launch.class"))
+for mc, build in forge.items():
+    full = mc + "-" + build
+    universal = jar("net/minecraftforge/fml/common/launcher/FMLTweaker.class")
+    put("files.minecraftforge.net/maven/net/minecraftforge/forge/%s/forge-%s-universal.jar" % (full, full), universal)
+    profile = {"install": {"profileName": "Forge", "target": "%s-Forge%s" % (mc, build), "path": "net.minecraftforge:forge:" + full,
+                           "version": "Forge " + build, "filePath": "forge-%s-universal.jar" % full, "minecraft": mc},
+               "versionInfo": {"id": "%s-Forge%s" % (mc, build), "time": "2015-06-01T00:00:00+00:00", "releaseTime": "2015-06-01T00:00:00+00:00",
+                               "type": "release", "inheritsFrom": mc, "jar": mc, "mainClass": "net.minecraft.launchwrapper.Launch",
+                               "minecraftArguments": "--username ${auth_player_name} --version ${version_name} --gameDir ${game_directory} --tweakClass net.minecraftforge.fml.common.launcher.FMLTweaker",
+                               "libraries": [{"name": "net.minecraftforge:forge:" + full, "url": "http://files.minecraftforge.net/maven/"},
+                                             {"name": "net.minecraft:launchwrapper:1.12"}]}}
+    b = io.BytesIO()
+    with zipfile.ZipFile(b, "w", zipfile.ZIP_DEFLATED) as z:
+        z.writestr("install_profile.json", json.dumps(profile, indent=2))
+        z.writestr("forge-%s-universal.jar" % full, universal)
+    put("files.minecraftforge.net/maven/net/minecraftforge/forge/%s/forge-%s-installer.jar" % (full, full), b.getvalue())
+    put("files.minecraftforge.net/maven/net/minecraftforge/forge/index_%s.html" % mc, "<html><body><table>" + installer_link(full) + "</table></body></html>")
+put("files.minecraftforge.net/index.html", "<html><body><ul>" + pad +
+    '<li class="li-version-list"><span>1.8</span><ul><li class="li-version-list-current">1.8</li></ul></li>' + pad +
+    '<li class="li-version-list"><span>1.7</span><ul><li><a href="' + maven + 'index_1.7.10.html">1.7.10</a></li></ul></li>' + pad +
+    "</ul><table>" + installer_link("1.8-" + forge["1.8"]) + "</table></body></html>")
+# OptiFine: a download page of a jar that holds the real link.
+put("optifine.net/adloadx", '<html><body><a href="downloadx?f=OptiFine_1.8.0_HD_U_H6.jar&x=5f2c">Download</a></body></html>')
+put("optifine.net/downloadx", jar("optifine/OptiFineTweaker.class"))
+
 def text(name, lines):
     with open(os.path.join(data, name), "w", encoding="utf-8") as f: f.write("\n".join(lines) + "\n")
 text("users.txt", ["Steve secret Steve -", "Alex secret Alex,Kai -", "Nobody secret - -", "Streamer secret Streamer twitch-token-1"])

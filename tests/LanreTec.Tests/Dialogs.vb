@@ -4,6 +4,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Answers the dialogs a job opens on the test's thread, in the order they appear: a message box
 ''' gets the button named by its answer ("" the first), LoginSelect the character of that index,
+''' FrmOptiFine and VersionSelect the version of that name,
 ''' FrmReg that e-mail address, an input box that text, Diagnosis is closed. Returns the message texts and form names seen.
 ''' </summary>
 Friend Module Dialogs
@@ -20,7 +21,7 @@ Friend Module Dialogs
                     For Each F As Form In Open
                         If Handled.Contains(F) OrElse Not F.Visible OrElse Not F.Modal OrElse Not F.IsHandleCreated Then Continue For
                         Dim Name As String = F.GetType.Name
-                        If Not {"MessageBoxForm", "Diagnosis", "LoginSelect", "FrmReg", "Form"}.Contains(Name) Then Continue For
+                        If Not {"MessageBoxForm", "Diagnosis", "LoginSelect", "FrmReg", "Form", "FrmOptiFine", "VersionSelect"}.Contains(Name) Then Continue For
                         Handled.Add(F)
                         Dim Answer As String = If(Seen.Count < Answers.Length, Answers(Seen.Count), "")
                         Dim Text As String = If(Name = "MessageBoxForm", F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F), Name)
@@ -55,6 +56,11 @@ Friend Module Dialogs
                 Pick.PerformClick()
             Case "LoginSelect"
                 CType(Control(F, "ComboBox1"), ComboBox).SelectedIndex = Val(Answer)
+                CType(Control(F, "Button1"), Button).PerformClick()
+            Case "FrmOptiFine", "VersionSelect"
+                ' A version list: the version named by the answer, then Install.
+                Dim List As ListBox = Control(F, "Listbox1")
+                List.SelectedIndex = List.Items.IndexOf(Answer)
                 CType(Control(F, "Button1"), Button).PerformClick()
             Case "FrmReg"
                 Control(F, "TextBox3").Text = Answer

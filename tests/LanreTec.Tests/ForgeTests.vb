@@ -1,0 +1,63 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' The Download tab's Forge sub-tab, and what the browser tabs hand on (OptiFine, mods), against
+''' the stand-in server.
+''' </summary>
+Public Class ForgeTests
+    Private Shared Function Prepared() As Frmmain
+        Dim Game = StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init() : BaseDownload.Init()
+        StartTests.RegisterJava(Game)
+        Dim F = StartTests.Main()
+        Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        F.Scan_MC()
+        Return F
+    End Function
+
+    <Fact>
+    Public Sub ForgeInstallsFromTheSiteAndItsVersionLaunches()
+        Dim F = Prepared()
+        Dim Forge = F.ForgeInstaller1
+        Dim Handle = Forge.Handle
+        Forge.Init()
+        Dim Versions As ListBox = GetType(ForgeInstaller).GetProperty("ListBox1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Forge)
+        For i = 1 To 100
+            Application.DoEvents()
+            If Versions.Items.Count > 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        ' The menu: versions under their Minecraft group, and the current one's installers listed.
+        Dim Menu As MenuStrip = GetType(ForgeInstaller).GetProperty("MenuStrip1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Forge)
+        Dim Group = Menu.Items.OfType(Of ToolStripMenuItem).First(Function(M) M.Text = "1.7")
+        Assert.Equal("1.7.10", Group.DropDownItems(0).Text)
+        Assert.Equal({"1.8-11.14.3.1450"}, Versions.Items.Cast(Of String).ToArray)
+        Versions.SelectedIndex = 0
+        GetType(ForgeInstaller).GetMethod("Button1_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forge, {Nothing, EventArgs.Empty})
+        Assert.Contains("1.8-Forge11.14.3.1450", F.ListBox1.Items.Cast(Of String))
+        Assert.True(File.Exists(".minecraft/libraries/net/minecraftforge/forge/1.8-11.14.3.1450/forge-1.8-11.14.3.1450.jar"))
+        Assert.True(File.Exists(".minecraft/libraries/net/minecraft/launchwrapper/1.12/launchwrapper-1.12.jar"))
+        ' Launched (its tweaker is broken here, so the start fails and the diagnosis is declined).
+        File.WriteAllText(".minecraft/versions/1.8-Forge11.14.3.1450/1.8-Forge11.14.3.1450.json", File.ReadAllText(".minecraft/versions/1.8-Forge11.14.3.1450/1.8-Forge11.14.3.1450.json").Replace("net.minecraft.launchwrapper.Launch", "net.minecraft.Missing"))
+        F.Scan_MC()
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8-Forge11.14.3.1450")
+        F.TextBox1.Text = "Steve" : F.TextBox2.Text = "1024" : F.ListBox3.SelectedIndex = 0
+        Dialogs.Answering(Sub() GetType(Frmmain).GetMethod("Button1_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty}), "No", "")
+        Assert.Matches("-cp .*forge-1\.8-11\.14\.3\.1450\.jar;.*launchwrapper-1\.12\.jar;.*\\versions\\1\.8\\1\.8\.jar net\.minecraft\.Missing --username Steve --version 1\.8-Forge11\.14\.3\.1450 .*--tweakClass", File.ReadAllText(".minecraft/java-standin.log"))
+    End Sub
+
+    <Fact>
+    Public Sub OptiFineAndModDownloadsInstallOntoTheChosenVersion()
+        Dim F = Prepared()
+        Dialogs.Answering(Sub() OptiFine.DownOptiFine(New Uri("http://optifine.net/adloadx?f=OptiFine_1.8.0_HD_U_H6.jar")), "1.8")
+        Assert.Contains("1.8.0_OptiFine", F.ListBox1.Items.Cast(Of String))
+        Assert.Contains("--tweakClass optifine.OptiFineTweaker", File.ReadAllText(".minecraft/versions/1.8.0_OptiFine/1.8.0_OptiFine.json"))
+        Assert.True(File.Exists(".minecraft/libraries/net/OptiFine/1.8.0_HD_U_H6/OptiFine-1.8.0_HD_U_H6.jar"))
+        Dim Seen = Dialogs.Answering(Sub() ModInstall.InstallMod("http://libraries.minecraft.net/com/example/demo/1.0/demo-1.0.jar"), "1.8", "")
+        Assert.Equal({"VersionSelect", "安装成功！"}, Seen)
+        Assert.True(File.Exists(".minecraft/versions/1.8/mods/demo-1.0.jar"))
+    End Sub
+End Class
