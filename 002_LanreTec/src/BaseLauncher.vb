@@ -92,7 +92,8 @@ Module BaseLauncher
             Return False
         End Try
         ' Every return path gives False.
-        Diag = New Diagnosis(My.Computer.FileSystem.ReadAllText(MC_Info(index).JSONPath), ERR)
+        ' An old-style version has no version file to send.
+        Diag = New Diagnosis(If(MC_Info(index).JSONPath = "", "", My.Computer.FileSystem.ReadAllText(MC_Info(index).JSONPath)), ERR)
         Return False
     End Function
     ''' <summary>

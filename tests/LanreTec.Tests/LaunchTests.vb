@@ -52,4 +52,47 @@ Public Class LaunchTests
         Assert.Equal("native lwjgl.dll", File.ReadAllText(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "lwjgl.dll")))
         Assert.False(Directory.Exists(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "META-INF")))
     End Sub
+
+    ''' <summary>Button1_Click of the main window on the version named, offline, with the answers given.</summary>
+    Private Shared Function Launch(Version As String, Name As String, Memory As String, ParamArray Answers() As String) As List(Of String)
+        Dim F = StartTests.Main()
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        F.Scan_MC()
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf(Version)
+        F.TextBox1.Text = Name : F.TextBox2.Text = Memory : F.ListBox3.SelectedIndex = 0
+        Return Dialogs.Answering(Sub() GetType(Frmmain).GetMethod("Button1_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty}), Answers)
+    End Function
+
+    <Fact>
+    Public Sub RefusesAnEmptyNameZeroMemoryAndAMissingLibrary()
+        Dim Game = StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init() : BaseDownload.Init()
+        StartTests.RegisterJava(Game)
+        Dim Seen = Launch("1.7.10", "", "1024")
+        Assert.Equal({language.langMsg(28)}, Seen)
+        Seen = Launch("1.7.10", "Steve", "0")
+        Assert.Equal({language.langMsg(46)}, Seen)
+        File.WriteAllText(".minecraft/versions/1.7.10/1.7.10.json", "{""id"": ""1.7.10"", ""mainClass"": ""Main"", ""libraries"": [{""name"": ""com.example:gone:1.0""}]}")
+        Seen = Launch("1.7.10", "Steve", "1024")
+        Assert.Equal({language.langMsg(72).Replace("\n", vbCrLf)}, Seen)
+    End Sub
+
+    <Fact>
+    Public Sub OldStyleLaunchRunsInTheBinFolder()
+        Dim Game = StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init() : BaseDownload.Init()
+        StartTests.RegisterJava(Game)
+        For Each Name In {"jinput.jar", "lwjgl.jar", "lwjgl_util.jar", "minecraft.jar"}
+            File.Delete(Path.Combine(Game, ".minecraft", "bin", Name))
+            Compression.ZipFile.Open(Path.Combine(Game, ".minecraft", "bin", Name), Compression.ZipArchiveMode.Create).Dispose()
+        Next
+        Directory.CreateDirectory(Path.Combine(Game, ".minecraft", "bin", "natives"))
+        BaseMain.mypath = Game & "\"
+        ' minecraft.jar lacks its main class here, so the start fails and the diagnosis is declined.
+        Dim Seen = Launch(language.langMsg(8) & ".minecraft\bin", "Steve", "512", "No", "")
+        Assert.Equal(language.langMsg(41).Replace("\n", vbNewLine), Seen(0))
+        Assert.StartsWith("-Xmx512m -Dsun.java2d.noddraw=true -Dsun.java2d.pmoffscreen=false -Dsun.java2d.d3d=false -Dsun.java2d.opengl=false -cp jinput.jar;lwjgl.jar;lwjgl_util.jar;minecraft.jar -Djava.library.path=.\natives net.minecraft.client.Minecraft Steve", File.ReadAllText(Path.Combine(Game, ".minecraft", "bin", "java-standin.log")))
+    End Sub
 End Class
