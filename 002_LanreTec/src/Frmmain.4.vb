@@ -251,6 +251,8 @@ ReloadAddons:
     End Sub
 
     Private Sub 中文繁体ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 中文繁体ToolStripMenuItem.Click
+        ' zh_TW converts the Simplified texts, as lang_init has it.
+        zh_CN.init()
         zh_TW.init()
         language.ReloadLang()
     End Sub

@@ -80,4 +80,23 @@ Public Class SettingsTests
         Assert.EndsWith("bin\javaw.exe", BaseMain.Java.DefaultJavaw)
         Assert.Contains("Java 1.8 installed", File.ReadAllText(".minecraft/temp/1.log"))
     End Sub
+
+    <Fact>
+    Public Sub LanguageMenuAndMirrorSwitchTakeEffectAtOnce()
+        Dim F = Prepared()
+        Menu(F, "EnglishToolStripMenuItem_Click")
+        Assert.Equal("Launch", F.Button1.Text)
+        Menu(F, "中文繁体ToolStripMenuItem_Click")
+        Assert.Equal("啟動", F.Button1.Text)
+        Menu(F, "中文简体ToolStripMenuItem_Click")
+        Assert.Equal("启动", F.Button1.Text)
+        ' CheckBox2: the BMCLAPI mirror after its question, the official source when cleared.
+        Dim Seen = Dialogs.Answering(Sub() F.CheckBox2.Checked = True, "Yes")
+        Assert.Equal({language.LangBMCLAPI.Replace("\n", vbCrLf)}, Seen)
+        Assert.True(BaseMain.BMCLAPI)
+        Assert.Equal("http://bmclapi2.bangbang93.com/indexes/", BaseDownload.indexesUrl)
+        F.CheckBox2.Checked = False
+        Assert.False(BaseMain.BMCLAPI)
+        Assert.Equal("http://s3.amazonaws.com/Minecraft.Download/indexes/", BaseDownload.indexesUrl)
+    End Sub
 End Class
