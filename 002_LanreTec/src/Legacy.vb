@@ -4,10 +4,10 @@ Namespace LanreTec
 Module Legacy
     Public Sub Launcher(Index As Integer, Mem As String, UN As String, Version As String, Optional SID As String = "None", Optional MaxWindow As Boolean = False)
         Dim st As New Text.StringBuilder
-        st.Append("-Xmx" & Mem & "m -Djava.library.path=Native -cp ")
+        st.Append("-Xmx" & Mem & "m -Djava.library.path=Native\" & MC_Info(Index).NativePath & " -cp ")
         For Each tmp In MC_Info(Index).libraries
-            If tmp.Native.windows Is Nothing Then Continue For
-            If tmp.Native.windows = "" Then Continue For
+            ' Natives are unpacked, not put on the class path (as Launcher.Launcher has it).
+            If tmp.Native.Is Then Continue For
             st.Append("libraries\" & BaseJSON.GetPath(tmp.Name)).Append(";")
         Next
         st.Append("versions\").Append(Version).Append("\").Append(Version).Append(".jar")

@@ -35,6 +35,10 @@ Public Class DownloadTests
         F.Button2_Click(Nothing, Nothing)
         Assert.True(File.Exists(Path.Combine(Game, ".minecraft", "versions", "1.8", "1.8.jar")))
         Assert.Contains("1.8", F.ListBox1.Items.Cast(Of String))
+        ' Menu M7 fetches its json again; the jar is kept when the user says No.
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8")
+        Dim Updated = Dialogs.Answering(Sub() Invoke("M7_Click", Nothing, EventArgs.Empty), "No", "")
+        Assert.Equal({language.langMsg(19), language.langMsg(44)}, Updated)
 
         ' Launch it offline with a broken main class, through the Java stand-in registered as Java:
         ' libraries, natives and the asset index are fetched, the start fails, and the crash

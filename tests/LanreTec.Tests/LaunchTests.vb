@@ -95,4 +95,25 @@ Public Class LaunchTests
         Assert.Equal(language.langMsg(41).Replace("\n", vbNewLine), Seen(0))
         Assert.StartsWith("-Xmx512m -Dsun.java2d.noddraw=true -Dsun.java2d.pmoffscreen=false -Dsun.java2d.d3d=false -Dsun.java2d.opengl=false -cp jinput.jar;lwjgl.jar;lwjgl_util.jar;minecraft.jar -Djava.library.path=.\natives net.minecraft.client.Minecraft Steve", File.ReadAllText(Path.Combine(Game, ".minecraft", "bin", "java-standin.log")))
     End Sub
+
+    <Fact>
+    Public Sub LegacyLaunchPutsTheLibrariesOnTheClassPathAndUnpacksTheNatives()
+        Dim Game = StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init() : BaseDownload.Init()
+        StartTests.RegisterJava(Game)
+        Directory.CreateDirectory(".minecraft/versions/1.5.2")
+        File.WriteAllText(".minecraft/versions/1.5.2/1.5.2.json", Parent.Replace("""id"": ""1.7.10""", """id"": ""1.5.2""").Replace("""assets"": ""1.7.10""", """assets"": ""legacy""").Replace("""minecraftArguments""", """processArguments"": ""legacy"", ""x""").Replace("net.minecraft.client.main.Main", "net.minecraft.Missing"))
+        For Each Jar In {".minecraft/versions/1.5.2/1.5.2.jar", ".minecraft/libraries/com/example/demo/1.0/demo-1.0.jar", ".minecraft/libraries/org/lwjgl/lwjgl/lwjgl-platform/2.9.1/lwjgl-platform-2.9.1-natives-windows.jar"}
+            Directory.CreateDirectory(Path.GetDirectoryName(Jar))
+            Using Z = Compression.ZipFile.Open(Jar, Compression.ZipArchiveMode.Create)
+                Z.CreateEntry("lwjgl.dll").Open().Dispose()
+            End Using
+        Next
+        ' The legacy assets lack the Chinese language file: go on (langMsg(47)), then decline the diagnosis.
+        Dim Seen = Launch("1.5.2", "Steve", "512", "Yes", "No", "")
+        Assert.Equal({language.langMsg(47).Replace("\n", vbCrLf), language.langMsg(41).Replace("\n", vbNewLine), "Diagnosis"}, Seen)
+        Dim Natives = Path.GetFileName(Directory.GetDirectories(".minecraft/Native").Single)
+        Assert.Equal("-Xmx512m -Djava.library.path=Native\" & Natives & "\ -cp libraries\com\example\demo\1.0\demo-1.0.jar;libraries\tv\twitch\twitch\5.16\twitch-5.16.jar;versions\1.5.2\1.5.2.jar net.minecraft.Missing Steve -" & vbLf, File.ReadAllText(".minecraft/java-standin.log"))
+    End Sub
 End Class
