@@ -7,10 +7,7 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class ForgeTests
     Private Shared Function Prepared() As Frmmain
-        Dim Game = StartTests.NewGameFolder()
-        language.lang = "zh-CN" : language.lang_init()
-        BaseMain.Init() : BaseDownload.Init()
-        StartTests.RegisterJava(Game)
+        Dim Game = StartTests.ReadyGame()
         Dim F = StartTests.Main()
         Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
         BaseMain.MC_Info = New List(Of BaseMain._MC_info)

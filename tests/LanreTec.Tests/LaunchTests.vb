@@ -65,10 +65,7 @@ Public Class LaunchTests
 
     <Fact>
     Public Sub RefusesAnEmptyNameZeroMemoryAndAMissingLibrary()
-        Dim Game = StartTests.NewGameFolder()
-        language.lang = "zh-CN" : language.lang_init()
-        BaseMain.Init() : BaseDownload.Init()
-        StartTests.RegisterJava(Game)
+        Dim Game = StartTests.ReadyGame()
         Dim Seen = Launch("1.7.10", "", "1024")
         Assert.Equal({language.langMsg(28)}, Seen)
         Seen = Launch("1.7.10", "Steve", "0")
@@ -80,10 +77,7 @@ Public Class LaunchTests
 
     <Fact>
     Public Sub OldStyleLaunchRunsInTheBinFolder()
-        Dim Game = StartTests.NewGameFolder()
-        language.lang = "zh-CN" : language.lang_init()
-        BaseMain.Init() : BaseDownload.Init()
-        StartTests.RegisterJava(Game)
+        Dim Game = StartTests.ReadyGame()
         For Each Name In {"jinput.jar", "lwjgl.jar", "lwjgl_util.jar", "minecraft.jar"}
             File.Delete(Path.Combine(Game, ".minecraft", "bin", Name))
             Compression.ZipFile.Open(Path.Combine(Game, ".minecraft", "bin", Name), Compression.ZipArchiveMode.Create).Dispose()
@@ -98,10 +92,7 @@ Public Class LaunchTests
 
     <Fact>
     Public Sub LegacyLaunchPutsTheLibrariesOnTheClassPathAndUnpacksTheNatives()
-        Dim Game = StartTests.NewGameFolder()
-        language.lang = "zh-CN" : language.lang_init()
-        BaseMain.Init() : BaseDownload.Init()
-        StartTests.RegisterJava(Game)
+        Dim Game = StartTests.ReadyGame()
         Directory.CreateDirectory(".minecraft/versions/1.5.2")
         File.WriteAllText(".minecraft/versions/1.5.2/1.5.2.json", Parent.Replace("""id"": ""1.7.10""", """id"": ""1.5.2""").Replace("""assets"": ""1.7.10""", """assets"": ""legacy""").Replace("""minecraftArguments""", """processArguments"": ""legacy"", ""x""").Replace("net.minecraft.client.main.Main", "net.minecraft.Missing"))
         For Each Jar In {".minecraft/versions/1.5.2/1.5.2.jar", ".minecraft/libraries/com/example/demo/1.0/demo-1.0.jar", ".minecraft/libraries/org/lwjgl/lwjgl/lwjgl-platform/2.9.1/lwjgl-platform-2.9.1-natives-windows.jar"}

@@ -7,10 +7,7 @@ Imports System.Reflection
 ''' </summary>
 Public Class SignInTests
     Private Shared Function Launch(Mode As Integer, User As String, Password As String, ParamArray Answers() As String) As Tuple(Of List(Of String), String)
-        Dim Game = StartTests.NewGameFolder()
-        language.lang = "zh-CN" : language.lang_init()
-        BaseMain.Init() : BaseDownload.Init()
-        StartTests.RegisterJava(Game)
+        Dim Game = StartTests.ReadyGame()
         Dim F = StartTests.Main()
         Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
         File.WriteAllText(".minecraft/versions/1.8/1.8.json", File.ReadAllText(".minecraft/versions/1.8/1.8.json").Replace("net.minecraft.client.main.Main", "net.minecraft.Missing"))

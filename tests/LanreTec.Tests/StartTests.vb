@@ -20,6 +20,18 @@ Public Class StartTests
     End Function
 
     ''' <summary>
+    ''' A game folder made current, the launcher's start done in Chinese with the official source, and
+    ''' the Java stand-in registered.
+    ''' </summary>
+    Friend Shared Function ReadyGame() As String
+        Dim Game = NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init() : BaseDownload.Init()
+        RegisterJava(Game)
+        Return Game
+    End Function
+
+    ''' <summary>
     ''' Registers the Java stand-in (stubs/Java) as the game folder's Java, as the start script does.
     ''' </summary>
     Friend Shared Sub RegisterJava(Game As String)
