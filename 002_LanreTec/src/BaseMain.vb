@@ -1,4 +1,4 @@
-﻿Option Compare Text
+Option Compare Text
 Imports Microsoft.Win32
 Imports System.Text
 

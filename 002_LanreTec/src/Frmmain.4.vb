@@ -1,4 +1,4 @@
-﻿Option Compare Text
+Option Compare Text
 Imports System.Runtime.InteropServices
 Imports System.Text
 Imports System.Collections.Generic
