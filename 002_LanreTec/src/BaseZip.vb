@@ -182,9 +182,8 @@ Module BaseZip
         Try
             ' The added backslash stops "Native\ab" from matching "Native\abc". Any path error
             ' counts as outside.
-            ' Under Mono GetFullPath may give "/" separators; both sides are compared with "\".
-            Dim Root As String = IO.Path.GetFullPath(BaseDir).Replace("/", "\").TrimEnd("\"c) & "\"
-            Dim Full As String = IO.Path.GetFullPath(Target).Replace("/", "\")
+            Dim Root As String = My.MappedFileSystem.FullPath(BaseDir).TrimEnd("\"c) & "\"
+            Dim Full As String = My.MappedFileSystem.FullPath(Target)
             Return Full.StartsWith(Root, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             Return False

@@ -256,9 +256,8 @@ Start:
     End Function
     Const i16777216 As Long = &H1000000
     Private Function IsInsideTarget(ByVal Target As String, ByVal EntryPath As String) As Boolean
-        ' Under Mono GetFullPath may give "/" separators; both sides are compared with "\".
-        Dim Base As String = System.IO.Path.GetFullPath(Target & "\").Replace("/", "\").TrimEnd("\"c) & "\"
-        Dim Full As String = System.IO.Path.GetFullPath(EntryPath).Replace("/", "\")
+        Dim Base As String = My.MappedFileSystem.FullPath(Target & "\").TrimEnd("\"c) & "\"
+        Dim Full As String = My.MappedFileSystem.FullPath(EntryPath)
         Return Full.StartsWith(Base, StringComparison.OrdinalIgnoreCase)
     End Function
     Private Sub IJC(ByRef i As Long, ByRef j As Long, ByRef buf() As Byte, ByRef FI As System.IO.FileStream)

@@ -265,9 +265,8 @@ Print:
             ' The root ends with a backslash, so a sibling such as "librariesX" does not pass the
             ' prefix check. Any path error returns False.
             Dim root As String = System.IO.Path.GetFullPath(".minecraft\libraries\")
-            Dim full As String = System.IO.Path.GetFullPath(System.IO.Path.Combine(root, relative.Replace("/", "\"))).Replace("/", "\")
-            ' Under Mono GetFullPath may give "/" separators; both sides are compared with "\".
-            root = root.Replace("/", "\").TrimEnd("\"c) & "\"
+            Dim full As String = My.MappedFileSystem.FullPath(System.IO.Path.Combine(root, relative.Replace("/", "\")))
+            root = My.MappedFileSystem.FullPath(root).TrimEnd("\"c) & "\"
             Return full.StartsWith(root, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             Return False

@@ -3,6 +3,7 @@
 ' and DirectoryExists still answer False for a relative path with backslashes or a name whose
 ' letter case differs. My.Computer.FileSystem is shadowed by a FileSystem that keeps every other
 ' member of the runtime's and maps the path for these two. On Windows the path is left as it is.
+' FullPath gives Path.GetFullPath in the Windows form for the launcher's inside-a-folder checks.
 Namespace My
     Partial Friend Class MyComputer
         Public Shadows ReadOnly Property FileSystem As MappedFileSystem
@@ -21,6 +22,14 @@ Namespace My
 
         Public Shared Shadows Function DirectoryExists(ByVal directory As String) As Boolean
             Return Microsoft.VisualBasic.FileIO.FileSystem.DirectoryExists(MapPath(directory))
+        End Function
+
+        ''' <summary>
+        ''' Path.GetFullPath in the Windows form, for the checks that a path stays inside a folder: under
+        ''' Mono it gives "/" separators (and, with MONO_IOMAP, a "/" added after a trailing "\").
+        ''' </summary>
+        Friend Shared Function FullPath(ByVal Path As String) As String
+            Return IO.Path.GetFullPath(Path).Replace("/", "\")
         End Function
 
         ''' <summary>
