@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -6,10 +5,6 @@ Imports System.Windows.Forms
 ''' deleted; and the Addon facade's sign-in.
 ''' </summary>
 Public Class AddonTests
-    Private Shared Sub Invoke(Name As String)
-        GetType(Frmmain).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(StartTests.Main, {StartTests.Main.Button16, EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub LoadsRunsAndDeletesTheExampleAddon()
         Dim Game = StartTests.NewGameFolder()
@@ -40,12 +35,12 @@ Public Class AddonTests
         ' queued for TimerAddon.
         F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.7.10")
         AddonBase.Addon_CMD.Clear()
-        Dim Seen = Dialogs.Answering(Sub() Invoke("Button17_Click"))
+        Dim Seen = StartTests.RunHandler("Button17_Click")
         Assert.Equal({"1.7.10: 1 keys, jar unpacked"}, Seen)
         Assert.True(Directory.Exists(Path.Combine(Game, ".minecraft", "versions", "1.7.10", "example-unpacked")))
         Assert.Equal({"scan_mc"}, AddonBase.Addon_CMD.ToArray)
         ' Button16 deletes it; the reload takes its menu item and tab away.
-        Seen = Dialogs.Answering(Sub() Invoke("Button16_Click"), "Yes")
+        Seen = StartTests.RunHandler("Button16_Click", "Yes")
         Assert.Single(Seen)
         Assert.False(File.Exists(Path.Combine(Game, "Addon", "ExampleAddon.dll")))
         Assert.Equal(-1, AddonBase.Addons.Count)

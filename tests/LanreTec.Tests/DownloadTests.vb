@@ -37,18 +37,15 @@ Public Class DownloadTests
         Assert.Contains("1.8", F.ListBox1.Items.Cast(Of String))
         ' Menu M7 fetches its json again; the jar is kept when the user says No.
         F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8")
-        Dim Updated = Dialogs.Answering(Sub() Invoke("M7_Click", Nothing, EventArgs.Empty), "No", "")
+        Dim Updated = StartTests.RunHandler("M7_Click", "No", "")
         Assert.Equal({language.langMsg(19), language.langMsg(44)}, Updated)
 
         ' Launch it offline with a broken main class, through the Java stand-in registered as Java:
         ' libraries, natives and the asset index are fetched, the start fails, and the crash
         ' report goes to the server, whose advice is shown.
         StartTests.RegisterJava(Game)
-        File.WriteAllText(".minecraft/versions/1.8/1.8.json", File.ReadAllText(".minecraft/versions/1.8/1.8.json").Replace("net.minecraft.client.main.Main", "net.minecraft.Missing"))
-        F.Scan_MC()
-        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8")
-        F.TextBox1.Text = "Steve" : F.TextBox2.Text = "1024" : F.ListBox3.SelectedIndex = 0
-        Dim Seen = Dialogs.Answering(Sub() Invoke("Button1_Click", Nothing, EventArgs.Empty), "Yes")
+        StartTests.BreakMainClass("1.8", "net.minecraft.client.main.Main")
+        Dim Seen = StartTests.Launch("1.8", "Steve", "", 0, "1024", "Yes")
         Assert.Equal({language.langMsg(41).Replace("\n", vbNewLine), "The version's jar lacks its main class: download the version again."}, Seen)
         Assert.True(File.Exists(".minecraft/libraries/com/example/demo/1.0/demo-1.0.jar"))
         Assert.True(File.Exists(".minecraft/assets/indexes/1.8.json"))
@@ -59,7 +56,7 @@ Public Class DownloadTests
         ' Menu M2 fetches the index again (langMsg(49) answered Yes) and its objects, here from the
         ' BMCLAPI mirror.
         BaseDownload.BMCL()
-        Seen = Dialogs.Answering(Sub() Invoke("获取资源文件ToolStripMenuItem_Click", Nothing, EventArgs.Empty), "Yes")
+        Seen = StartTests.RunHandler("获取资源文件ToolStripMenuItem_Click", "Yes")
         BaseDownload.Init()
         Assert.Equal({language.langMsg(49)}, Seen)
         Assert.Equal(3, Directory.GetFiles(".minecraft/assets/objects", "*", SearchOption.AllDirectories).Length)

@@ -38,11 +38,8 @@ Public Class ForgeTests
         Assert.True(File.Exists(".minecraft/libraries/net/minecraftforge/forge/1.8-11.14.3.1450/forge-1.8-11.14.3.1450.jar"))
         Assert.True(File.Exists(".minecraft/libraries/net/minecraft/launchwrapper/1.12/launchwrapper-1.12.jar"))
         ' Launched (its tweaker is broken here, so the start fails and the diagnosis is declined).
-        File.WriteAllText(".minecraft/versions/1.8-Forge11.14.3.1450/1.8-Forge11.14.3.1450.json", File.ReadAllText(".minecraft/versions/1.8-Forge11.14.3.1450/1.8-Forge11.14.3.1450.json").Replace("net.minecraft.launchwrapper.Launch", "net.minecraft.Missing"))
-        F.Scan_MC()
-        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8-Forge11.14.3.1450")
-        F.TextBox1.Text = "Steve" : F.TextBox2.Text = "1024" : F.ListBox3.SelectedIndex = 0
-        Dialogs.Answering(Sub() GetType(Frmmain).GetMethod("Button1_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty}), "No", "")
+        StartTests.BreakMainClass("1.8-Forge11.14.3.1450", "net.minecraft.launchwrapper.Launch")
+        StartTests.Launch("1.8-Forge11.14.3.1450", "Steve", "", 0, "1024", "No", "")
         Assert.Matches("-cp .*forge-1\.8-11\.14\.3\.1450\.jar;.*launchwrapper-1\.12\.jar;.*\\versions\\1\.8\\1\.8\.jar net\.minecraft\.Missing --username Steve --version 1\.8-Forge11\.14\.3\.1450 .*--tweakClass", File.ReadAllText(".minecraft/java-standin.log"))
     End Sub
 

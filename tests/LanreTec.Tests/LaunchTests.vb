@@ -53,25 +53,15 @@ Public Class LaunchTests
         Assert.False(Directory.Exists(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "META-INF")))
     End Sub
 
-    ''' <summary>Button1_Click of the main window on the version named, offline, with the answers given.</summary>
-    Private Shared Function Launch(Version As String, Name As String, Memory As String, ParamArray Answers() As String) As List(Of String)
-        Dim F = StartTests.Main()
-        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
-        F.Scan_MC()
-        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf(Version)
-        F.TextBox1.Text = Name : F.TextBox2.Text = Memory : F.ListBox3.SelectedIndex = 0
-        Return Dialogs.Answering(Sub() GetType(Frmmain).GetMethod("Button1_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty}), Answers)
-    End Function
-
     <Fact>
     Public Sub RefusesAnEmptyNameZeroMemoryAndAMissingLibrary()
         Dim Game = StartTests.ReadyGame()
-        Dim Seen = Launch("1.7.10", "", "1024")
+        Dim Seen = StartTests.Launch("1.7.10", "", "", 0, "1024")
         Assert.Equal({language.langMsg(28)}, Seen)
-        Seen = Launch("1.7.10", "Steve", "0")
+        Seen = StartTests.Launch("1.7.10", "Steve", "", 0, "0")
         Assert.Equal({language.langMsg(46)}, Seen)
         File.WriteAllText(".minecraft/versions/1.7.10/1.7.10.json", "{""id"": ""1.7.10"", ""mainClass"": ""Main"", ""libraries"": [{""name"": ""com.example:gone:1.0""}]}")
-        Seen = Launch("1.7.10", "Steve", "1024")
+        Seen = StartTests.Launch("1.7.10", "Steve", "", 0, "1024")
         Assert.Equal({language.langMsg(72).Replace("\n", vbCrLf)}, Seen)
     End Sub
 
@@ -85,7 +75,7 @@ Public Class LaunchTests
         Directory.CreateDirectory(Path.Combine(Game, ".minecraft", "bin", "natives"))
         BaseMain.mypath = Game & "\"
         ' minecraft.jar lacks its main class here, so the start fails and the diagnosis is declined.
-        Dim Seen = Launch(language.langMsg(8) & ".minecraft\bin", "Steve", "512", "No", "")
+        Dim Seen = StartTests.Launch(language.langMsg(8) & ".minecraft\bin", "Steve", "", 0, "512", "No", "")
         Assert.Equal(language.langMsg(41).Replace("\n", vbNewLine), Seen(0))
         Assert.StartsWith("-Xmx512m -Dsun.java2d.noddraw=true -Dsun.java2d.pmoffscreen=false -Dsun.java2d.d3d=false -Dsun.java2d.opengl=false -cp jinput.jar;lwjgl.jar;lwjgl_util.jar;minecraft.jar -Djava.library.path=.\natives net.minecraft.client.Minecraft Steve", File.ReadAllText(Path.Combine(Game, ".minecraft", "bin", "java-standin.log")))
     End Sub
@@ -102,7 +92,7 @@ Public Class LaunchTests
             End Using
         Next
         ' The legacy assets lack the Chinese language file: go on (langMsg(47)), then decline the diagnosis.
-        Dim Seen = Launch("1.5.2", "Steve", "512", "Yes", "No", "")
+        Dim Seen = StartTests.Launch("1.5.2", "Steve", "", 0, "512", "Yes", "No", "")
         Assert.Equal({language.langMsg(47).Replace("\n", vbCrLf), language.langMsg(41).Replace("\n", vbNewLine), "Diagnosis"}, Seen)
         Dim Natives = Path.GetFileName(Directory.GetDirectories(".minecraft/Native").Single)
         Assert.Equal("-Xmx512m -Djava.library.path=Native\" & Natives & "\ -cp libraries\com\example\demo\1.0\demo-1.0.jar;libraries\tv\twitch\twitch\5.16\twitch-5.16.jar;versions\1.5.2\1.5.2.jar net.minecraft.Missing Steve -" & vbLf, File.ReadAllText(".minecraft/java-standin.log"))

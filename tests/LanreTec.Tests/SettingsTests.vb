@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Settings, the version menu, the quick-start shortcut and the Java install of the main window.
 ''' </summary>
@@ -14,10 +12,6 @@ Public Class SettingsTests
         F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.7.10")
         BaseMain.SelVersion = "1.7.10"
         Return F
-    End Function
-
-    Private Shared Function Menu(F As Frmmain, Handler As String, ParamArray Answers() As String) As List(Of String)
-        Return Dialogs.Answering(Sub() GetType(Frmmain).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty}), Answers)
     End Function
 
     <Fact>
@@ -41,20 +35,20 @@ Public Class SettingsTests
         ' M4: MCBN.ini, edited in the notepad stand-in, gives the version its Java arguments.
         Environment.SetEnvironmentVariable("PATH", Path.Combine(ConsoleTests.Root, "stubs", "path") & ":" & Environment.GetEnvironmentVariable("PATH"))
         Environment.SetEnvironmentVariable("STANDIN_NOTEPAD_TEXT", "-Xmn128m")
-        Menu(F, "懒人包设定ToolStripMenuItem_Click")
+        StartTests.RunHandler("懒人包设定ToolStripMenuItem_Click")
         Assert.Equal("-Xmn128m", BaseMain.MC_Info(F.ListBox1.Items.IndexOf("1.7.10")).Args)
         ' M1: the mods folder is made.
-        Dim Seen = Menu(F, "进入ModsToolStripMenuItem_Click")
+        Dim Seen = StartTests.RunHandler("进入ModsToolStripMenuItem_Click")
         Assert.True(Directory.Exists(".minecraft/versions/1.7.10/mods"))
         Assert.Equal(language.langMsg(62).Replace("\n", ""), Seen(0))
         ' M5: json, folder and list take the new name.
-        Menu(F, "重命名版本ToolStripMenuItem_Click", "Mine")
+        StartTests.RunHandler("重命名版本ToolStripMenuItem_Click", "Mine")
         Assert.True(File.Exists(".minecraft/versions/Mine/Mine.json"))
         Assert.False(Directory.Exists(".minecraft/versions/1.7.10"))
         Assert.Contains("Mine", F.ListBox1.Items.Cast(Of String))
         ' M0: deleted after the question.
         BaseMain.SelVersion = "Mine"
-        Menu(F, "删除此版本ToolStripMenuItem_Click", "Yes")
+        StartTests.RunHandler("删除此版本ToolStripMenuItem_Click", "Yes")
         Assert.False(Directory.Exists(".minecraft/versions/Mine"))
         Assert.DoesNotContain("Mine", F.ListBox1.Items.Cast(Of String))
     End Sub
@@ -84,11 +78,11 @@ Public Class SettingsTests
     <Fact>
     Public Sub LanguageMenuAndMirrorSwitchTakeEffectAtOnce()
         Dim F = Prepared()
-        Menu(F, "EnglishToolStripMenuItem_Click")
+        StartTests.RunHandler("EnglishToolStripMenuItem_Click")
         Assert.Equal("Launch", F.Button1.Text)
-        Menu(F, "中文繁体ToolStripMenuItem_Click")
+        StartTests.RunHandler("中文繁体ToolStripMenuItem_Click")
         Assert.Equal("啟動", F.Button1.Text)
-        Menu(F, "中文简体ToolStripMenuItem_Click")
+        StartTests.RunHandler("中文简体ToolStripMenuItem_Click")
         Assert.Equal("启动", F.Button1.Text)
         ' CheckBox2: the BMCLAPI mirror after its question, the official source when cleared.
         Dim Seen = Dialogs.Answering(Sub() F.CheckBox2.Checked = True, "Yes")

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Launches from the main window with each sign-in mode against the stand-in server. The version's
 ''' main class is missing, so the Java stand-in records the command line and fails, and the launch
@@ -7,15 +5,11 @@ Imports System.Reflection
 ''' </summary>
 Public Class SignInTests
     Private Shared Function Launch(Mode As Integer, User As String, Password As String, ParamArray Answers() As String) As Tuple(Of List(Of String), String)
-        Dim Game = StartTests.ReadyGame()
-        Dim F = StartTests.Main()
+        StartTests.ReadyGame()
+        StartTests.Main()
         Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
-        File.WriteAllText(".minecraft/versions/1.8/1.8.json", File.ReadAllText(".minecraft/versions/1.8/1.8.json").Replace("net.minecraft.client.main.Main", "net.minecraft.Missing"))
-        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
-        F.Scan_MC()
-        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8")
-        F.TextBox1.Text = User : F.TextBox3.Text = Password : F.TextBox2.Text = "1024" : F.ListBox3.SelectedIndex = Mode
-        Dim Seen = Dialogs.Answering(Sub() GetType(Frmmain).GetMethod("Button1_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty}), Answers)
+        StartTests.BreakMainClass("1.8", "net.minecraft.client.main.Main")
+        Dim Seen = StartTests.Launch("1.8", User, Password, Mode, "1024", Answers)
         Return Tuple.Create(Seen, If(File.Exists(".minecraft/java-standin.log"), File.ReadAllText(".minecraft/java-standin.log"), ""))
     End Function
 

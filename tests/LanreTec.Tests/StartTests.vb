@@ -43,6 +43,36 @@ Public Class StartTests
         Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\JavaSoft\Java Runtime Environment\1.8").SetValue("JavaHome", Path.Combine(Game, "jre"))
     End Sub
 
+    ''' <summary>
+    ''' The version's main class replaced by one no jar holds, so that its start fails in the Java
+    ''' stand-in and ends in the crash diagnosis instead of ending the test process.
+    ''' </summary>
+    Friend Shared Sub BreakMainClass(Version As String, MainClass As String)
+        Dim Json As String = ".minecraft/versions/" & Version & "/" & Version & ".json"
+        File.WriteAllText(Json, File.ReadAllText(Json).Replace(MainClass, "net.minecraft.Missing"))
+    End Sub
+
+    ''' <summary>
+    ''' Button1_Click of the main window on the version named, after a rescan, with the login mode,
+    ''' name, password and memory given; the dialogs get the answers given.
+    ''' </summary>
+    Friend Shared Function Launch(Version As String, Name As String, Password As String, Mode As Integer, Memory As String, ParamArray Answers() As String) As List(Of String)
+        Dim F = Main()
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        F.Scan_MC()
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf(Version)
+        F.TextBox1.Text = Name : F.TextBox3.Text = Password : F.TextBox2.Text = Memory : F.ListBox3.SelectedIndex = Mode
+        Return RunHandler("Button1_Click", Answers)
+    End Function
+
+    ''' <summary>
+    ''' Runs a private event handler of the main window (no sender, empty event data), answering the
+    ''' dialogs it opens; returns their texts.
+    ''' </summary>
+    Friend Shared Function RunHandler(Handler As String, ParamArray Answers() As String) As List(Of String)
+        Return Dialogs.Answering(Sub() GetType(Frmmain).GetMethod(Handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, {Nothing, EventArgs.Empty}), Answers)
+    End Function
+
     ' The launcher's own default instance of the main window (My.Forms lives in its assembly).
     Friend Shared Function Main() As Frmmain
         ' As under Application.Run, so that a download window's worker ends its dialog.
