@@ -146,9 +146,10 @@ Module Server
     End Function
 
     ' ---- sign-ins ----
-    Private Function Find(Name As String, Password As String) As String()
+    ' The user a request names under NameKey, when its PasswordKey field holds that user's password.
+    Private Function Find(Of T)(Request As Dictionary(Of String, T), NameKey As String, PasswordKey As String) As String()
         Dim U As String() = Nothing
-        If Name IsNot Nothing AndAlso Users.TryGetValue(Name, U) AndAlso U(1) = Password Then Return U
+        If Request.ContainsKey(NameKey) AndAlso Request.ContainsKey(PasswordKey) AndAlso Users.TryGetValue(CStr(CObj(Request(NameKey))), U) AndAlso U(1) = CStr(CObj(Request(PasswordKey))) Then Return U
         Return Nothing
     End Function
 
@@ -170,7 +171,7 @@ Module Server
     ' The legacy login answers six ':'-separated fields (time, "deprecated", profile name, session, profile id, 0) or an error text.
     Private Function LegacyLogin(F As Dictionary(Of String, String)) As String
         If Val(If(F.ContainsKey("version"), F("version"), "")) < 13 Then Return "Old version"
-        Dim U = Find(If(F.ContainsKey("user"), F("user"), Nothing), If(F.ContainsKey("password"), F("password"), Nothing))
+        Dim U = Find(F, "user", "password")
         If U Is Nothing Then Return "Bad login"
         If Profiles(U).Length = 0 Then Return "User not premium"
         Return Now.Ticks & ":deprecated:" & Profiles(U)(0) & ":" & Session(U) & ":" & Md5(Profiles(U)(0)) & ":0"
@@ -191,7 +192,7 @@ Module Server
 
     Private Function Yggdrasil(Post As String, ByRef Status As Integer) As String
         Dim R = Json.Deserialize(Of Dictionary(Of String, Object))(Post)
-        Dim U = Find(If(R.ContainsKey("username"), CStr(R("username")), Nothing), If(R.ContainsKey("password"), CStr(R("password")), Nothing))
+        Dim U = Find(R, "username", "password")
         If U Is Nothing Then
             Status = 403
             Return Json.Serialize(New Dictionary(Of String, Object) From {{"error", "ForbiddenOperationException"}, {"errorMessage", "Invalid credentials. Invalid username or password."}})
