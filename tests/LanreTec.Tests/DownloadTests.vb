@@ -43,7 +43,6 @@ Public Class DownloadTests
         ' Launch it offline with a broken main class, through the Java stand-in registered as Java:
         ' libraries, natives and the asset index are fetched, the start fails, and the crash
         ' report goes to the server, whose advice is shown.
-        StartTests.RegisterJava(Game)
         StartTests.BreakMainClass("1.8", "net.minecraft.client.main.Main")
         Dim Seen = StartTests.Launch("1.8", "Steve", "", 0, "1024", "Yes")
         Assert.Equal({language.langMsg(41).Replace("\n", vbNewLine), "The version's jar lacks its main class: download the version again."}, Seen)

@@ -7,7 +7,8 @@ Imports System.Text
 ''' </summary>
 Public Class StartTests
     ''' <summary>
-    ''' A game folder with one new-style and one old-style version, made the current directory.
+    ''' A game folder with one new-style and one old-style version, made the current directory, with
+    ''' the Java stand-in registered as its Java (as the start script does), so that no start asks for Java.
     ''' </summary>
     Friend Shared Function NewGameFolder() As String
         Dim Dir As String = Path.Combine(Path.GetTempPath(), "lanretec-" & Guid.NewGuid.ToString("N"))
@@ -16,18 +17,17 @@ Public Class StartTests
         File.WriteAllText(Path.Combine(Dir, ".minecraft", "versions", "1.7.10", "1.7.10.json"), "{""id"": ""1.7.10""}")
         File.WriteAllText(Path.Combine(Dir, ".minecraft", "bin", "minecraft.jar"), "")
         Environment.CurrentDirectory = Dir
+        RegisterJava(Dir)
         Return Dir
     End Function
 
     ''' <summary>
-    ''' A game folder made current, the launcher's start done in Chinese with the official source, and
-    ''' the Java stand-in registered.
+    ''' A game folder made current and the launcher's start done in Chinese with the official source.
     ''' </summary>
     Friend Shared Function ReadyGame() As String
         Dim Game = NewGameFolder()
         language.lang = "zh-CN" : language.lang_init()
         BaseMain.Init() : BaseDownload.Init()
-        RegisterJava(Game)
         Return Game
     End Function
 
