@@ -1,6 +1,7 @@
 #!/bin/sh
 # Starts the console launcher (001_LanreTecCMD) under Mono, under Xvfb when no DISPLAY is set (its
-# messages are message boxes). With no arguments the plain build runs. With MODE USER [PASSWORD]
+# messages are message boxes). With no arguments a copy with mode 0 (not initialized, as a user gets it
+# before LanreTec initializes it) is written into the game folder and runs. With MODE USER [PASSWORD]
 # [KIND] (no password for mode 3) (mode 1 MineLogin, 2 legacy login, 3 offline, 4 skinme; kind 1 old, 2 new, the default)
 # stubs/init-console.py writes an initialized copy into the game folder (stubs/make-game.sh) that
 # starts its 1.7.10 (kind 2) or its .minecraft\bin game (kind 1) through the Java stand-in, and runs it.
@@ -21,7 +22,8 @@ if [ $# -gt 0 ]; then
   fi
   cp "$root/001_LanreTecCMD/src/bin/Debug/net48/WscriptShell.dll" "$game/"
   python3 "$root/stubs/init-console.py" "$exe" "$game/LanreTecCMD.exe" "$mode" "$2" "$3" "$kind" "$game/" "$game/jre/bin/javaw.exe" "$args"
-  exe="$game/LanreTecCMD.exe"
 fi
+[ $# -gt 0 ] || { mkdir -p "$game" && python3 "$root/stubs/init-console.py" "$exe" "$game/LanreTecCMD.exe" 0; }
+exe="$game/LanreTecCMD.exe"
 if [ -n "${DISPLAY:-}" ]; then exec mono "$exe"; fi
 exec xvfb-run -a mono "$exe"

@@ -71,22 +71,22 @@ Module Module1
                 Select Case Val(result)
                     Case 0
                         MsgBox("使用时出现网络问题")
-                        If Mode = 2 Then End
+                        If Mode = 1 Then End
                     Case 1
                         MsgBox("用户名或密码不合法")
-                        If Mode = 2 Then End
+                        If Mode = 1 Then End
                     Case 2
                         MsgBox("使用时出现内部错误")
-                        If Mode = 2 Then End
+                        If Mode = 1 Then End
                     Case 3
                         MsgBox("用户不存在,请注册")
-                        If Mode = 2 Then End
+                        If Mode = 1 Then End
                     Case 4
                         MsgBox("需要验证")
-                        If Mode = 2 Then End
+                        If Mode = 1 Then End
                     Case 5
                         MsgBox("密码错误,请使用LanreTec重新初始化")
-                        If Mode = 2 Then End
+                        If Mode = 1 Then End
                     Case 100
                         Console.WriteLine("认证成功")
                     Case Else

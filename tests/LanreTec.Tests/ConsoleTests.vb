@@ -21,7 +21,12 @@ Public Class ConsoleTests
         Dim P = Process.Start(Start)
         P.StandardInput.Write(Input)
         P.StandardInput.Close()
-        If Not P.WaitForExit(20000) Then P.Kill()
+        ' Its message boxes (windows named LanreTecCMD) are answered with Enter, as a click on OK.
+        For i = 1 To 40
+            If P.WaitForExit(500) Then Exit For
+            Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^LanreTecCMD$ windowfocus key Return") With {.UseShellExecute = False}).WaitForExit()
+        Next
+        If Not P.HasExited Then P.Kill()
         Dim Log As String = Path.Combine(Game, IIf(Kind = "1", ".minecraft/bin/", ""), "java-standin.log")
         For i = 1 To 50
             If File.Exists(Log) AndAlso New FileInfo(Log).Length > 0 Then Return File.ReadAllText(Log)
@@ -38,6 +43,11 @@ Public Class ConsoleTests
     <Fact>
     Public Sub MineLoginSignsInAndStartsTheOldGameInItsBinFolder()
         Assert.Equal("-cp minecraft.jar net.minecraft.client.Minecraft Steve" & vbLf, Run("1", "", "1", "Steve", "secret"))
+    End Sub
+
+    <Fact>
+    Public Sub MineLoginRefusalEndsWithoutAGame()
+        Assert.Equal("", Run("2", "", "1", "Steve", "wrong"))
     End Sub
 
     <Fact>
