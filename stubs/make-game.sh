@@ -20,7 +20,7 @@ if [ ! -d "$game/.minecraft" ]; then
 import sys, zipfile
 mc = sys.argv[1]
 def jar(path, *names):
-    with zipfile.ZipFile(path, "w") as z:
+    with zipfile.ZipFile(path, "w", zipfile.ZIP_DEFLATED) as z:
         for n in names: z.writestr(n, "stand-in " + n)
 jar(mc + "/versions/1.7.10/1.7.10.jar", "net/minecraft/client/main/Main.class")
 jar(mc + "/libraries/com/example/demo/1.0/demo-1.0.jar", "com/example/Demo.class")

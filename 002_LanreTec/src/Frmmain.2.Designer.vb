@@ -158,6 +158,7 @@ Partial Class Frmmain
         Me.TabAddon.SuspendLayout()
         Me.TabAddon_main.SuspendLayout()
         Me.TabAddon_Onuse.SuspendLayout()
+        Me.GroupBox6.SuspendLayout()
         Me.TabAddon_update.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -1215,6 +1216,9 @@ Partial Class Frmmain
         Me.GroupBox6.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.GroupBox6.Controls.Add(Me.LabAddonInfo)
+        Me.GroupBox6.Controls.Add(Me.Button17)
+        Me.GroupBox6.Controls.Add(Me.Button16)
         Me.GroupBox6.Location = New System.Drawing.Point(200, 25)
         Me.GroupBox6.Name = "GroupBox6"
         Me.GroupBox6.Size = New System.Drawing.Size(375, 252)
@@ -1345,6 +1349,8 @@ Partial Class Frmmain
         Me.TabAddon_main.ResumeLayout(False)
         Me.TabAddon_Onuse.ResumeLayout(False)
         Me.TabAddon_Onuse.PerformLayout()
+        Me.GroupBox6.ResumeLayout(False)
+        Me.GroupBox6.PerformLayout()
         Me.TabAddon_update.ResumeLayout(False)
         Me.TabAddon_update.PerformLayout()
         Me.ResumeLayout(False)

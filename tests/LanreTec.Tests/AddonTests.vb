@@ -31,6 +31,11 @@ Public Class AddonTests
         F.ListBox5.SelectedIndex = 0
         Assert.Contains("Unpacks the selected version's jar", F.LabAddonInfo.Text)
         Assert.True(F.Button17.Enabled)
+        ' The info text and both buttons stand inside the add-on tab's group box.
+        For Each C As Control In {F.LabAddonInfo, F.Button16, F.Button17}
+            Assert.Same(F.GroupBox6, C.Parent)
+            Assert.True(F.GroupBox6.ClientRectangle.Contains(C.Bounds), C.Name)
+        Next
         ' Button17 runs its sub, which goes through the facade: the jar is unpacked and a rescan
         ' queued for TimerAddon.
         F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.7.10")
@@ -39,6 +44,11 @@ Public Class AddonTests
         Assert.Equal({"1.7.10: 1 keys, jar unpacked"}, Seen)
         Assert.True(Directory.Exists(Path.Combine(Game, ".minecraft", "versions", "1.7.10", "example-unpacked")))
         Assert.Equal({"scan_mc"}, AddonBase.Addon_CMD.ToArray)
+        ' Its menu item on the version list runs the same sub.
+        Directory.Delete(Path.Combine(Game, ".minecraft", "versions", "1.7.10", "example-unpacked"), True)
+        Seen = Dialogs.Answering(Sub() F.ContextMenuStrip1.Items(MenuItems).PerformClick())
+        Assert.Equal({"1.7.10: 1 keys, jar unpacked"}, Seen)
+        Assert.True(Directory.Exists(Path.Combine(Game, ".minecraft", "versions", "1.7.10", "example-unpacked")))
         ' Button16 deletes it; the reload takes its menu item and tab away.
         Seen = StartTests.RunHandler("Button16_Click", "Yes")
         Assert.Single(Seen)
