@@ -26,10 +26,10 @@ if [ ! -f "$data/server.pfx" ]; then
   openssl pkcs12 -export -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1 -inkey server.key -in server.pem \
     -passout pass:standin -out server.pfx
 fi
-# The update offered as Update.zip is the launcher as built here.
+# The update offered as Update.zip and as LanreTec.exe is the launcher as built here.
 launcher="$root/002_LanreTec/src/bin/Debug/net48/LanreTec.exe"
 [ -f "$launcher" ] && python3 -c "import sys, zipfile; zipfile.ZipFile(sys.argv[1], 'w', zipfile.ZIP_DEFLATED).write(sys.argv[2], 'LanreTec.exe')" \
-  "$data/www/main.raldalia.example/update/Update.zip" "$launcher"
+  "$data/www/main.raldalia.example/update/Update.zip" "$launcher" && cp "$launcher" "$data/www/main.raldalia.example/update/"
 # The Java installer offered by javadl.sun.com is the Java stand-in, which installs itself.
 java="$root/stubs/Java/bin/Debug/net48/javaw.exe"
 [ -f "$java" ] || dotnet build "$root/stubs/Java/Java.vbproj" >/dev/null

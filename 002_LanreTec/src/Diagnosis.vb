@@ -63,7 +63,7 @@ Public Class Diagnosis
                 My.Application.DoEvents()
             Catch ex As Exception
                 MsgBox(ex.Message)
-                Me.Close()
+                Me.Enabled = True : Me.Close()
                 Exit Sub
             End Try
             Try
@@ -82,6 +82,8 @@ Public Class Diagnosis
                 ' The first reply byte selects the reply type; a closed stream gives -1 and lands
                 ' in Case Else.
                 Dim code As Integer = tcp.GetStream.ReadByte
+                ' The upload is over: enabled again, as a disabled form ignores Close under Mono.
+                Me.Enabled = True
                 Select Case code
                     Case 6 '文本信息
                         Dim hw As New IO.MemoryStream

@@ -265,7 +265,7 @@ Partial Class Frmmain
             Case FileType.Exe
                 Dim B As New Queue(Of String)
                 B.Enqueue(UpdateInfo.UpdateInfo(ListBox2.SelectedIndex).FileUrl)
-                B.Enqueue(".minecraft\temp\MCBN\LanreTec.exe")
+                B.Enqueue(".minecraft\temp\MCBN\Update\LanreTec.exe")
                 Dim Dl As New FrmDownLoad(B, "libraries", Nothing, Nothing)
                 Dl.Start()
                 If Dl.Suc Then
@@ -273,7 +273,7 @@ Partial Class Frmmain
                     With mc.StartInfo
                         .WorkingDirectory = My.Computer.FileSystem.CurrentDirectory
                         .Arguments = "update"
-                        .FileName = My.MappedFileSystem.MapPath(".\.minecraft\temp\MCBN\LanreTec.exe")
+                        .FileName = My.MappedFileSystem.MapPath(".\.minecraft\temp\MCBN\Update\LanreTec.exe")
                     End With
                     mc.Start()
                     Process.GetCurrentProcess.Kill()

@@ -105,6 +105,7 @@ def text(name, lines):
 text("users.txt", ["Steve secret Steve -", "Alex secret Alex,Kai -", "Nobody secret - -", "Streamer secret Streamer twitch-token-1"])
 # Offers: version|type (128 and up: alpha)|file type (0 web page, 1 zip, 2 exe)|url|text.
 text("update.txt", ["9.0.1.0|0|1|http://main.raldalia.example:88/update/Update.zip|New launcher 9.0.1",
+                    "9.0.1.1|0|2|http://main.raldalia.example:88/update/LanreTec.exe|New launcher 9.0.1.1 as an exe",
                     "9.0.0.5|128|0|http://main.raldalia.example:88/update/notes.htm|Alpha 9.0.0.5: see the notes",
                     "0.9.0.0|0|2|http://main.raldalia.example:88/update/LanreTec.exe|Older than any build"])
 put("main.raldalia.example/update/notes.htm", "<html><body>Notes of 9.0.0.5</body></html>")

@@ -46,6 +46,8 @@ Public Class DownloadTests
         StartTests.BreakMainClass("1.8", "net.minecraft.client.main.Main")
         Dim Seen = StartTests.Launch("1.8", "Steve", "", 0, "1024", "Yes")
         Assert.Equal({language.langMsg(41).Replace("\n", vbNewLine), "The version's jar lacks its main class: download the version again."}, Seen)
+        ' The diagnosis window closes after the reply.
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(W) TypeOf W Is Diagnosis AndAlso W.Visible)
         Assert.True(File.Exists(".minecraft/libraries/com/example/demo/1.0/demo-1.0.jar"))
         Assert.True(File.Exists(".minecraft/assets/indexes/1.8.json"))
         Dim Natives = Directory.GetDirectories(".minecraft/Native").Single

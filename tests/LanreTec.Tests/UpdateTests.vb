@@ -25,18 +25,18 @@ Public Class UpdateTests
         Check()
         Assert.True(BaseMain.UpdateInfo.NeedUpdate)
         With BaseMain.UpdateInfo
-            Assert.Equal({"9.0.1.0", "9.0.0.5"}, .UpdateInfo.Select(Function(U) U.NewVersion).ToArray)
-            Assert.Equal({BaseMain.FileType.Zip, BaseMain.FileType.htm}, .UpdateInfo.Select(Function(U) U.FileType).ToArray)
-            Assert.Equal("http://main.raldalia.example:88/update/Update.zip", .UpdateInfo(0).FileUrl)
-            Assert.Equal("Alpha 9.0.0.5: see the notes", .UpdateInfo(1).Message)
+            Assert.Equal({"9.0.1.1", "9.0.1.0", "9.0.0.5"}, .UpdateInfo.Select(Function(U) U.NewVersion).ToArray)
+            Assert.Equal({BaseMain.FileType.Exe, BaseMain.FileType.Zip, BaseMain.FileType.htm}, .UpdateInfo.Select(Function(U) U.FileType).ToArray)
+            Assert.Equal("http://main.raldalia.example:88/update/Update.zip", .UpdateInfo(1).FileUrl)
+            Assert.Equal("Alpha 9.0.0.5: see the notes", .UpdateInfo(2).Message)
         End With
         ' The window shows them in the update tab and the title.
         Dim F = StartTests.Main()
         F.ListBox2.Items.Clear()
         GetType(Frmmain).GetMethod("TimerUpdateGet_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {Nothing, EventArgs.Empty})
-        Assert.Equal({"9.0.1.0", "9.0.0.5"}, F.ListBox2.Items.Cast(Of String).ToArray)
+        Assert.Equal({"9.0.1.1", "9.0.1.0", "9.0.0.5"}, F.ListBox2.Items.Cast(Of String).ToArray)
         Assert.EndsWith(language.langUI(49), F.Text)
-        F.ListBox2.SelectedIndex = 1
+        F.ListBox2.SelectedIndex = 2
         Assert.Contains("Alpha 9.0.0.5: see the notes", F.Label11.Text)
         ' The info request went out with the update check.
         For i = 1 To 50
