@@ -187,7 +187,7 @@ Module DownLoadlibraries
                 Else
 Print:
                     Try
-                        My.Computer.FileSystem.DeleteFile(".minecraft\libraries\" & Replace(fan, "/", "\"))
+                        My.Computer.FileSystem.DeleteFile(".minecraft\libraries\" & Path)
                     Catch ex As Exception
                         MsgBox(ex.Message)
                         Return False

@@ -160,8 +160,7 @@ Public Class FrmDownLoad
     End Sub
 
     Public Sub Start()
-        ' The worker starts before the modal dialog blocks, and hiding the form in
-        ' RunWorkerCompleted ends ShowDialog.
+        ' The worker starts before the modal dialog blocks, and RunWorkerCompleted ends ShowDialog.
         Me.BackgroundWorker1.RunWorkerAsync()
         '窗体运行
         Try
@@ -207,10 +206,9 @@ Public Class FrmDownLoad
         If (e.CloseReason() = CloseReason.WindowsShutDown) Then
             End
         End If
-        ' Only a close by the user asks for confirmation. The worker ends the dialog by hiding it,
-        ' not closing it. Mono reports the callers' Close of the hidden form as UserClosing too,
-        ' and the user can't close a hidden form.
-        If e.CloseReason = CloseReason.UserClosing AndAlso Visible Then
+        ' Only a close by the user during the download asks for confirmation. Mono reports the
+        ' worker's DialogResult and the callers' Close of the finished form as UserClosing too.
+        If e.CloseReason = CloseReason.UserClosing AndAlso BackgroundWorker1.IsBusy Then
             If MsgBox(language.langMsg(17), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Abort()
             Else
@@ -471,7 +469,8 @@ NewDowStart:
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        Me.Hide()
+        ' A dialog ends by its DialogResult, which gives the owner back (Hide leaves it disabled under Mono).
+        If Modal Then DialogResult = DialogResult.OK Else Me.Hide()
     End Sub
 
     Private Sub Init_lang()

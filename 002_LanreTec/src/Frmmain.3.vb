@@ -416,6 +416,7 @@ Partial Class Frmmain
         End If
         DL.Assets = version
         DL.AssetsUrl = url
+        resources.AskKeepIndex(version)
         DL.Start()
     End Sub
 

@@ -39,6 +39,16 @@ Public Class DownloadTests
         F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8")
         Dim Updated = StartTests.RunHandler("M7_Click", "No", "")
         Assert.Equal({language.langMsg(19), language.langMsg(44)}, Updated)
+        ' On a version the server lacks, M7 fails and leaves its json as it was.
+        Directory.CreateDirectory(".minecraft/versions/9.9")
+        Dim Json As String = File.ReadAllText(".minecraft/versions/1.8/1.8.json").Replace("""id"": ""1.8""", """id"": ""9.9""")
+        File.WriteAllText(".minecraft/versions/9.9/9.9.json", Json)
+        F.Scan_MC()
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("9.9")
+        Updated = StartTests.RunHandler("M7_Click", "No", "")
+        Assert.Equal(language.langMsg(61).Replace("\n", vbCrLf), Updated.Last)
+        Assert.Equal(Json, File.ReadAllText(".minecraft/versions/9.9/9.9.json"))
+        F.ListBox1.SelectedIndex = F.ListBox1.Items.IndexOf("1.8")
 
         ' Launch it offline with a broken main class, through the Java stand-in registered as Java:
         ' libraries, natives and the asset index are fetched, the start fails, and the crash
@@ -53,6 +63,12 @@ Public Class DownloadTests
         Dim Natives = Directory.GetDirectories(".minecraft/Native").Single
         Assert.True(File.Exists(Path.Combine(Natives, "lwjgl.dll")))
         Assert.Contains("-Djava.library.path=.\Native\" & Path.GetFileName(Natives) & "\ -cp", File.ReadAllText(".minecraft/java-standin.log"))
+
+        ' A broken library jar of 1.8 (its json gives the size) is deleted and downloaded again.
+        Dim Demo As String = ".minecraft/libraries/com/example/demo/1.0/demo-1.0.jar", Good As Byte() = File.ReadAllBytes(Demo)
+        File.WriteAllText(Demo, "broken")
+        Assert.Empty(Dialogs.Answering(Sub() Assert.True(DownLoadlibraries.Downlibraries(F.ListBox1.SelectedIndex, False, "1.8"))))
+        Assert.Equal(Good, File.ReadAllBytes(Demo))
 
         ' Menu M2 fetches the index again (langMsg(49) answered Yes) and its objects, here from the
         ' BMCLAPI mirror.
