@@ -49,7 +49,6 @@ Friend Class FrmOptiFine
                     ' entry; the selected entry is left as it was.
                     MC_Info.Add(MC_Info(Listbox1.SelectedIndex).Clone)
                     With MC_Info(MC_Info.Count - 1)
-                        MC_Info(MC_Info.Count - 1).ID = 1
                         .ID &= "_OptiFine"
                         ReDim Preserve .libraries(UBound(.libraries) + 1)
                         ' "OptiFine_1.8.0_A.jar" gives "1.8.0_A", and the file moves to

@@ -810,6 +810,7 @@ Partial Class Frmmain
         Me.TabPage7.Name = "TabPage7"
         Me.TabPage7.Size = New System.Drawing.Size(584, 283)
         Me.TabPage7.TabIndex = 1
+        Me.TabPage7.Text = "Forge"
         '
         'ForgeInstaller1
         '
@@ -828,6 +829,7 @@ Partial Class Frmmain
         Me.TabPage8.Name = "TabPage8"
         Me.TabPage8.Size = New System.Drawing.Size(584, 283)
         Me.TabPage8.TabIndex = 2
+        Me.TabPage8.Text = "OptiFine"
         '
         'ToolStrip30
         '
@@ -896,6 +898,7 @@ Partial Class Frmmain
         Me.TabPage9.Name = "TabPage9"
         Me.TabPage9.Size = New System.Drawing.Size(584, 283)
         Me.TabPage9.TabIndex = 3
+        Me.TabPage9.Text = "Mods"
         '
         'ToolStrip3
         '

@@ -93,7 +93,7 @@ for mc, build in forge.items():
     put("files.minecraftforge.net/maven/net/minecraftforge/forge/%s/forge-%s-installer.jar" % (full, full), b.getvalue())
     put("files.minecraftforge.net/maven/net/minecraftforge/forge/index_%s.html" % mc, "<html><body><table>" + installer_link(full) + "</table></body></html>")
 put("files.minecraftforge.net/index.html", "<html><body><ul>" + pad +
-    '<li class="li-version-list"><span>1.8</span><ul><li class="li-version-list-current">1.8</li></ul></li>' + pad +
+    '<li class="li-version-list">\n    <span>1.8</span>\n    <ul>\n        <li class="li-version-list-current">1.8</li>\n    </ul>\n</li>' + pad +
     '<li class="li-version-list"><span>1.7</span><ul><li><a href="' + maven + 'index_1.7.10.html">1.7.10</a></li></ul></li>' + pad +
     "</ul><table>" + installer_link("1.8-" + forge["1.8"]) + "</table></body></html>")
 # OptiFine: a download page of a jar that holds the real link.
@@ -108,6 +108,8 @@ text("update.txt", ["9.0.1.0|0|1|http://main.raldalia.example:88/update/Update.z
                     "9.0.1.1|0|2|http://main.raldalia.example:88/update/LanreTec.exe|New launcher 9.0.1.1 as an exe",
                     "9.0.0.5|128|0|http://main.raldalia.example:88/update/notes.htm|Alpha 9.0.0.5: see the notes",
                     "0.9.0.0|0|2|http://main.raldalia.example:88/update/LanreTec.exe|Older than any build"])
+# A shared map, as a Baidu link hands it on: a zip to unpack into .minecraft.
+put("main.raldalia.example/share/world.zip", jar("saves/World1/level.dat"))
 put("main.raldalia.example/update/notes.htm", "<html><body>Notes of 9.0.0.5</body></html>")
 text("info.txt", ["1|255,0,0|Welcome to LanreTec|http://main.raldalia.example:88/index.htm", "1|0,0,255|Feedback is on the update tab|http://main.raldalia.example:88/feedback.htm"])
 text("diagnosis.txt", ["Could not find or load main class|The version's jar lacks its main class: download the version again.",

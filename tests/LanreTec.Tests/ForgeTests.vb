@@ -31,6 +31,7 @@ Public Class ForgeTests
         Dim Menu As MenuStrip = GetType(ForgeInstaller).GetProperty("MenuStrip1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Forge)
         Dim Group = Menu.Items.OfType(Of ToolStripMenuItem).First(Function(M) M.Text = "1.7")
         Assert.Equal("1.7.10", Group.DropDownItems(0).Text)
+        Assert.Equal("1.8", Menu.Items.OfType(Of ToolStripMenuItem).First(Function(M) M.Text = "1.8").DropDownItems(0).Text)
         Assert.Equal({"1.8-11.14.3.1450"}, Versions.Items.Cast(Of String).ToArray)
         Versions.SelectedIndex = 0
         GetType(ForgeInstaller).GetMethod("Button1_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forge, {Nothing, EventArgs.Empty})
@@ -53,5 +54,33 @@ Public Class ForgeTests
         Dim Seen = Dialogs.Answering(Sub() ModInstall.InstallMod("http://libraries.minecraft.net/com/example/demo/1.0/demo-1.0.jar"), "1.8", "")
         Assert.Equal({"VersionSelect", "安装成功！"}, Seen)
         Assert.True(File.Exists(".minecraft/versions/1.8/mods/demo-1.0.jar"))
+    End Sub
+
+    <Fact>
+    Public Sub OptiFineOnAForgeVersionIsNamedAfterIt()
+        StartTests.ReadyGame()
+        Dim Id As String = "1.7.10-Forge10.13.4.1448", Folder As String = ".minecraft/versions/" & Id & "/"
+        Directory.CreateDirectory(Folder)
+        File.WriteAllText(Folder & Id & ".json", "{""id"": """ & Id & """, ""time"": ""2014-06-26"", ""releaseTime"": ""2014-06-26"", ""type"": ""release"", ""minimumLauncherVersion"": 13, " &
+            """mainClass"": ""net.minecraft.launchwrapper.Launch"", ""minecraftArguments"": ""--tweakClass cpw.mods.fml.common.launcher.FMLTweaker"", ""libraries"": [{""name"": ""com.example:demo:1.0""}]}")
+        File.WriteAllText(Folder & Id & ".jar", "")
+        Directory.CreateDirectory(".minecraft/temp")
+        File.WriteAllText(".minecraft/temp/OptiFine_1.7.10_HD_U_B7.jar", "")
+        BaseMain.MC_Info = New List(Of BaseMain._MC_info)
+        StartTests.Main.Scan_MC()
+        Dim Seen = Dialogs.Answering(Sub() Call New FrmOptiFine(".minecraft\temp\OptiFine_1.7.10_HD_U_B7.jar").ShowDialog(), Id)
+        Assert.Equal({"FrmOptiFine"}, Seen)
+        Assert.Contains(Id & "_OptiFine", StartTests.Main.ListBox1.Items.Cast(Of String))
+        Assert.True(File.Exists(Folder.Replace(Id, Id & "_OptiFine") & Id & "_OptiFine.json"))
+    End Sub
+
+    <Fact>
+    Public Sub BaiduDownloadTakesTheRealNameAndUnpacksAZip()
+        StartTests.ReadyGame()
+        Directory.CreateDirectory(".minecraft/temp/baidupan")
+        Dim Dl As New FrmDownLoad(New Queue(Of String)({"http://main.raldalia.example:88/share/world.zip", ".\.minecraft\temp\baidupan\AutoName"}), "baidupan", Nothing, AddressOf BaiduPan.DownBaiduPanAfter)
+        Dl.Start()
+        Assert.Equal(".\.minecraft\temp\baidupan\world.zip", Dl.FileName)
+        Assert.True(File.Exists(".minecraft/saves/World1/level.dat"))
     End Sub
 End Class
