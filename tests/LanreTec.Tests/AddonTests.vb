@@ -30,6 +30,7 @@ Public Class AddonTests
         F.FreshAddons()
         F.ListBox5.SelectedIndex = 0
         Assert.Contains("Unpacks the selected version's jar", F.LabAddonInfo.Text)
+        Assert.Matches("[0-9a-f]{16}$", F.LabAddonInfo.Text)
         Assert.True(F.Button17.Enabled)
         ' The info text and both buttons stand inside the add-on tab's group box.
         For Each C As Control In {F.LabAddonInfo, F.Button16, F.Button17}
