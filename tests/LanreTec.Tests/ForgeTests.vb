@@ -79,7 +79,12 @@ Public Class ForgeTests
         StartTests.ReadyGame()
         Directory.CreateDirectory(".minecraft/temp/baidupan")
         Dim Dl As New FrmDownLoad(New Queue(Of String)({"http://main.raldalia.example:88/share/world.zip", ".\.minecraft\temp\baidupan\AutoName"}), "baidupan", Nothing, AddressOf BaiduPan.DownBaiduPanAfter)
+        ' A window open beside the download window is usable again once it ends.
+        Dim Beside As New Form
+        Beside.Show()
         Dl.Start()
+        Assert.True(Beside.Enabled)
+        Beside.Close()
         Assert.Equal(".\.minecraft\temp\baidupan\world.zip", Dl.FileName)
         Assert.True(File.Exists(".minecraft/saves/World1/level.dat"))
     End Sub
