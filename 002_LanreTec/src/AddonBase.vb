@@ -64,7 +64,9 @@ Friend Module AddonBase
             Frmmain.ContextMenuStrip1.Items.Remove(Addons.ToolStripMenuItems(i))
         Next
         i = 0 : For i = 0 To Addons.TabPageCount
-            Addons.TabPages(i).Parent.Controls.Remove(Addons.TabPages(i))
+            ' A page that was never added (unknown host, or its add-on failed once the slot was
+            ' taken) has no parent to be removed from.
+            If Addons.TabPages(i)?.Parent IsNot Nothing Then Addons.TabPages(i).Parent.Controls.Remove(Addons.TabPages(i))
         Next
         Init()
     End Sub
@@ -90,7 +92,9 @@ Friend Module AddonBase
                     Try
                         My.Computer.FileSystem.DeleteFile(".\Addon\" & My.Computer.FileSystem.GetFileInfo(i).Name)
                     Catch ex As Exception
+                        ' The old file stays: the new one waits in Update for the next load.
                         MsgBox(ex.Message)
+                        Continue For
                     End Try
                 End If
                 My.Computer.FileSystem.MoveFile(i, ".\Addon\" & My.Computer.FileSystem.GetFileInfo(i).Name)
@@ -106,6 +110,8 @@ Friend Module AddonBase
             ' The array grows in steps of ten. At Count 0 it becomes indexes 0–10, and at Count 10
             ' it becomes 0–20.
             If Addons.Count Mod 10 = 0 Then ReDim Preserve Addons.DLL(Addons.Count + 10)
+            ' A slot released by a failed add-on is cleared, so nothing of it carries over.
+            Addons.DLL(Addons.Count) = Nothing
             Addons.DLL(Addons.Count).Key = ""
             Addons.DLL(Addons.Count).Path = i
             Addons.DLL(Addons.Count).FileVersion = b.GetName.Version.ToString
@@ -146,6 +152,10 @@ Friend Module AddonBase
                                 End If
                                 Addons.DLL(Addons.Count).Version = Bu(1)
                             Case "type"
+                                If Bu.Length < 2 Then
+                                    MsgBox(language.langMsg(2) & vbCrLf & i)
+                                    GoTo err
+                                End If
                                 Select Case Bu(1).ToLower
                                     Case "contextmenu", "context"
                                         If Bu.Length < 2 Then
@@ -173,9 +183,9 @@ Friend Module AddonBase
                                             GoTo err
                                         End Try
                                         ' A shallow MemberwiseClone of x is stored and added to
-                                        ' the menu, and x itself is then disposed.
+                                        ' the menu. It shares x's dropdown and handlers, so x is
+                                        ' not disposed.
                                         Addons.ToolStripMenuItems(Addons.ToolStripMenuItemsCount) = x.CopyTo
-                                        x.Dispose()
                                         Frmmain.ContextMenuStrip1.Items.Add(Addons.ToolStripMenuItems(Addons.ToolStripMenuItemsCount))
                                     Case "tabpage", "tab", "page"
                                         If Bu.Length < 3 Then
@@ -229,19 +239,23 @@ Friend Module AddonBase
                                             Case "main"
                                                 Frmmain.TabControl1.Controls.Add(Addons.TabPages(Addons.TabPageCount))
                                             Case Else
-                                                MsgBox(language.langMsg(52) & vbCrLf & BuStr(1) & vbCrLf & i)
+                                                MsgBox(language.langMsg(52) & vbCrLf & Str & vbCrLf & i)
                                                 Continue For
                                         End Select
                                         ' Moves on to the next returned string; this Continue For
                                         ' belongs to the loop over BuStr.
                                         Continue For
                                     Case Else
-                                        MsgBox(language.langMsg(52) & vbCrLf & BuStr(1) & vbCrLf & i)
+                                        MsgBox(language.langMsg(52) & vbCrLf & Str & vbCrLf & i)
                                         Continue For
                                 End Select
                             ' "zhhsvr" needs no extra field, while "url" and "function" store
                             ' Bu(2) as Update.Info.
                             Case "update"
+                                If Bu.Length < 2 Then
+                                    MsgBox(language.langMsg(2) & vbCrLf & i)
+                                    GoTo err
+                                End If
                                 Select Case Bu(1).ToLower
                                     Case "zhhsvr"
                                         If Bu.Length < 2 Then
@@ -264,7 +278,7 @@ Friend Module AddonBase
                                         Addons.DLL(Addons.Count).Update.Type = AddonUpdateType.[function]
                                         Addons.DLL(Addons.Count).Update.Info = Bu(2)
                                     Case Else
-                                        MsgBox(language.langMsg(52) & vbCrLf & BuStr(1) & vbCrLf & i)
+                                        MsgBox(language.langMsg(52) & vbCrLf & Str & vbCrLf & i)
                                         Continue For
                                 End Select
                             Case "name"
@@ -294,7 +308,7 @@ Friend Module AddonBase
                             Case Else
                                 ' An unknown key only shows a message, and the remaining strings
                                 ' are still processed.
-                                MsgBox(language.langMsg(52) & vbCrLf & BuStr(1) & vbCrLf & i)
+                                MsgBox(language.langMsg(52) & vbCrLf & Str & vbCrLf & i)
                                 Continue For
                         End Select
                     Next

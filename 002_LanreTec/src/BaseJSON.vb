@@ -201,13 +201,11 @@ Module BaseJSON
                                                         ' Each OS is looked up in its own Try, so a missing
                                                         ' classifier for one OS does not stop the others.
                                                         jsonval = .Values(ii).Objects.GetValue("classifiers", CompareMethod.Text)
+                                                        ' The classifier keys are the names of this library's
+                                                        ' "natives" entry, read here when it comes after
+                                                        ' "downloads" in the library object.
+                                                        If retval.libraries(j).Native.windows Is Nothing Then GetNatives(.GetValue("natives", CompareMethod.Text).Objects, retval.libraries(j).Native)
                                                         Try
-                                                            ' The classifier key is the OS name read from this
-                                                            ' library's "natives" entry, so "natives" has to
-                                                            ' come before "downloads" in the library object. If
-                                                            ' it comes later, this lookup does not see the name
-                                                            ' from this library, and no native download is
-                                                            ' recorded for that OS.
                                                             nativeval = jsonval.Objects.GetValue(retval.libraries(j).Native.windows, CompareMethod.Text)
                                                             Try
                                                                 retval.libraries(j).Native.win18.path = nativeval.Objects.GetValue("path", CompareMethod.Text).Strings

@@ -142,11 +142,12 @@ Module BaseZip
                 Windows.Close()
             End If
 
+            ' The file downloaded above is unpacked; a jar that can't be unpacked fails the launch.
             Dim Zip As New ClsZip
             Try
-                Zip.Unzip(".minecraft\libraries\" + GetPath([LIb].Name).Replace(".jar", "-" + [LIb].Native.windows.Replace("${arch}", ARCH) + ".jar"), ".minecraft\Native\" & NativeFolder, ClsZip.Mode.Unzip)
+                If Not Zip.Unzip(SBD, ".minecraft\Native\" & NativeFolder, ClsZip.Mode.Unzip) Then Return False
             Catch ex As Exception
-
+                Return False
             End Try
             ' Exclude entries use forward slashes. A trailing slash deletes a whole directory,
             ' otherwise a single file. Entries that resolve outside the folder are skipped.

@@ -142,7 +142,7 @@ XB:
                                     Else
                                         My.Computer.FileSystem.CreateDirectory(My.Computer.FileSystem.GetFileInfo(Target & "\" & HI.Info.File_name.Replace("/", "\")).DirectoryName)
                                     End If
-                                    DeCompress(Buff_File, Target & "\" & HI.Info.File_name.Replace("/", "\"), HI)
+                                    If Not DeCompress(Buff_File, Target & "\" & HI.Info.File_name.Replace("/", "\"), HI) Then FI.Close() : Return False
                                 End If
                         End Select
 
@@ -225,14 +225,21 @@ XB:
         Dim DeS As System.IO.Compression.DeflateStream
         Dim ToBFC() As Byte
         Dim i As SByte = -1
+        ' A stored entry (method 0) holds the file as it is.
+        If HI.Info.Compression_method = "0" Then My.Computer.FileSystem.WriteAllBytes(Target, Buff, False) : Return True
 Start:
         i += 1S
         MS = New System.IO.MemoryStream(Buff)
         DeS = New System.IO.Compression.DeflateStream(MS, System.IO.Compression.CompressionMode.Decompress)
         ToBFC = New Byte() {}
         ReDim ToBFC(CInt(HI.Info.Uncompressed_size - 1))
+        Dim Got As Integer = 0, n As Integer
         Try
-            DeS.Read(ToBFC, 0, CInt(HI.Info.Uncompressed_size))
+            ' One Read may return only a part, so it reads until the entry is full or the data ends.
+            Do
+                n = DeS.Read(ToBFC, Got, ToBFC.Length - Got)
+                Got += n
+            Loop While n > 0 AndAlso Got < ToBFC.Length
         Catch ex As System.IO.InvalidDataException
             If i <> 0 Then
                 Return False
@@ -244,7 +251,7 @@ Start:
             DeS.Close()
             GoTo Start
         End Try
-        If ToBFC.Length <> HI.Info.Uncompressed_size Then
+        If Got <> HI.Info.Uncompressed_size Then
             MsgBox("Unzip Hard Error!!!")
         End If
 
@@ -372,7 +379,7 @@ Start:
             Next
             Crc = 1
         End If
-        Dim ans As String = CStr(&HFFFFFFFFUI)
+        Dim ans As UInt32 = &HFFFFFFFFUI
 
         For Each b As Byte In data
             b = b Xor (ans And 255)

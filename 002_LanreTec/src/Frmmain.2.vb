@@ -465,7 +465,7 @@ Partial Friend Class Frmmain
                         WebBaiduPan.Url = New Uri("http://" & UpdateURL & ":88/Support/LanreTec/baidupan.htm")
                         RaiseEvent Max()
                     Case Else
-                        If TabControl3.SelectedTab.Tag.ToLower Is Nothing Then
+                        If TabControl3.SelectedTab.Tag Is Nothing Then
                             RaiseEvent Nomal()
                             Exit Sub
                         ElseIf TabControl3.SelectedTab.Tag.ToLower = "max" Then

@@ -61,6 +61,44 @@ Public Class AddonTests
     End Sub
 
     <Fact>
+    Public Sub BadDirectivesAreNamedAndDroppedAndReloadTakesTheRestBack()
+        StartTests.NewGameFolder()
+        language.lang = "zh-CN" : language.lang_init()
+        BaseMain.Init()
+        Dim F = StartTests.Main()
+        Dim MenuItems = F.ContextMenuStrip1.Items.Count, Pages = F.TabControl3.TabPages.Count
+        Directory.CreateDirectory("Addon")
+        For Each Name In {"a", "b", "c", "d"}
+            File.Copy(Path.Combine(ConsoleTests.Root, "tests", "TestAddon", "bin", "Debug", "net48", "TestAddon.dll"), Path.Combine("Addon", Name & ".dll"))
+        Next
+        ' One block of directives per copy, in load order: a type without its kind (the slot, named
+        ' and versioned, is released), a page for an unknown host, an unknown key alone, then a menu
+        ' item and a page on the download tab.
+        File.WriteAllText("addon-test.txt", Join({"name:Old", "version:1", "type", "", "type:tab:nowhere:X", "", "wrong", "", "version:2", "type:context:Menu", "type:tab:download:Page"}, vbLf))
+        Dim Seen = Dialogs.Answering(Sub() AddonBase.Init())
+        Assert.Equal(3, Seen.Count)
+        Assert.StartsWith(language.langMsg(2) & vbCrLf, Seen(0))
+        Assert.StartsWith(language.langMsg(52) & vbCrLf & "type:tab:nowhere:X" & vbCrLf, Seen(1))
+        Assert.StartsWith(language.langMsg(52) & vbCrLf & "wrong" & vbCrLf, Seen(2))
+        ' The released slot's name and version don't carry over to the next add-on.
+        Assert.Equal(2, AddonBase.Addons.Count)
+        Assert.Null(AddonBase.Addons.DLL(0).Name)
+        Assert.Equal(Pages + 1, F.TabControl3.TabPages.Count)
+        Assert.Equal("Menu", F.ContextMenuStrip1.Items(MenuItems).Text)
+        ' The added page, which has no Tag, can be selected (the tabs raise Selected once they have
+        ' their handles).
+        Assert.NotEqual(IntPtr.Zero, F.TabControl1.Handle)
+        F.TabControl3.SelectedIndex = Pages
+        F.TabControl1.SelectedIndex = 1
+        F.TabControl1.SelectedIndex = 0
+        F.TabControl3.SelectedIndex = 0
+        Seen = Dialogs.Answering(Sub() AddonBase.Reload())
+        Assert.Empty(Seen)
+        Assert.Equal(MenuItems, F.ContextMenuStrip1.Items.Count)
+        Assert.Equal(Pages, F.TabControl3.TabPages.Count)
+    End Sub
+
+    <Fact>
     Public Sub FacadeSignsInWithYggdrasil()
         language.lang = "zh-CN" : language.lang_init()
         Dim Info = New Addon().Login(Addon.LoginType.Yggdrasil, "Steve", "secret")

@@ -51,7 +51,40 @@ Public Class LaunchTests
         Assert.True(BaseZip.UnzipNatives(V))
         Assert.Equal("native lwjgl.dll", File.ReadAllText(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "lwjgl.dll")))
         Assert.False(Directory.Exists(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "META-INF")))
+        ' A newer library lists its downloads before its natives, as version files do; the file its
+        ' classifier names holds the dll stored, without compression.
+        Dim Stored As String = ".minecraft/libraries/custom/lwjgl-natives.jar"
+        Directory.CreateDirectory(Path.GetDirectoryName(Stored))
+        File.WriteAllBytes(Stored, StoredZip("lwjgl.dll", Text.Encoding.ASCII.GetBytes("stored lwjgl.dll")))
+        Dim NewStyle As String = "{""id"": ""1.8"", ""libraries"": [{""downloads"": {""classifiers"": {""natives-windows"": {""path"": ""custom/lwjgl-natives.jar"", ""sha1"": ""-"", ""size"": 0, ""url"": ""https://libraries.minecraft.net/custom/lwjgl-natives.jar""}}}, " &
+            """name"": ""org.lwjgl.lwjgl:lwjgl-platform:2.9.4"", ""natives"": {""windows"": ""natives-windows""}, ""extract"": {""exclude"": [""META-INF/""]}}]}"
+        V = BaseJSON.json_analyse(NewStyle, "", False, True)
+        Assert.True(BaseZip.UnzipNatives(V))
+        Assert.Equal("stored lwjgl.dll", File.ReadAllText(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "lwjgl.dll")))
+        ' A jar whose entry can't be inflated fails the unpacking, and with it the launch.
+        Dim Damaged As Byte() = File.ReadAllBytes(Jar)
+        Damaged(30 + BitConverter.ToUInt16(Damaged, 26) + BitConverter.ToUInt16(Damaged, 28)) = &HFF
+        File.WriteAllBytes(Jar, Damaged)
+        V = BaseJSON.json_analyse(Parent, "", False, True)
+        Assert.False(BaseZip.UnzipNatives(V))
     End Sub
+
+    ' A zip of one entry stored without compression (method 0).
+    Private Shared Function StoredZip(Name As String, Data As Byte()) As Byte()
+        Dim Crc As UInteger = &HFFFFFFFFUI
+        For Each B In Data
+            Crc = Crc Xor B
+            For k = 1 To 8
+                Crc = If((Crc And 1UI) = 1UI, (Crc >> 1) Xor &HEDB88320UI, Crc >> 1)
+            Next
+        Next
+        Dim M As New MemoryStream, W As New BinaryWriter(M), N = Text.Encoding.ASCII.GetBytes(Name)
+        W.Write(&H4034B50UI) : W.Write(20S) : W.Write(0S) : W.Write(0S) : W.Write(0UI) : W.Write(Not Crc) : W.Write(Data.Length) : W.Write(Data.Length) : W.Write(CShort(N.Length)) : W.Write(0S) : W.Write(N) : W.Write(Data)
+        Dim Central = M.Position
+        W.Write(&H2014B50UI) : W.Write(20S) : W.Write(20S) : W.Write(0S) : W.Write(0S) : W.Write(0UI) : W.Write(Not Crc) : W.Write(Data.Length) : W.Write(Data.Length) : W.Write(CShort(N.Length)) : W.Write(0S) : W.Write(0S) : W.Write(0S) : W.Write(0S) : W.Write(0UI) : W.Write(0UI) : W.Write(N)
+        W.Write(&H6054B50UI) : W.Write(0S) : W.Write(0S) : W.Write(1S) : W.Write(1S) : W.Write(CInt(M.Position - Central)) : W.Write(CInt(Central)) : W.Write(0S)
+        Return M.ToArray
+    End Function
 
     <Fact>
     Public Sub RefusesAnEmptyNameZeroMemoryAndAMissingLibrary()
