@@ -575,8 +575,10 @@ args:"
             Case PROCESSORState.Err, PROCESSORState.X64
                 If RegRoot1 Is Nothing Then
                     If RegRoot3 Is Nothing Then
+                        ' None unless DownJava installs one and reads it anew.
+                        Java = New _JavaState(True)
                         DownJava()
-                        Return New _JavaState(True)
+                        Return Java
                     Else
                         Return New _JavaState(False, CheckReg(RegRoot3))
                     End If
@@ -589,8 +591,9 @@ args:"
                 End If
             Case Else
                 If RegRoot1 Is Nothing Then
+                    Java = New _JavaState(True)
                     DownJava()
-                    Return New _JavaState(True)
+                    Return Java
                 Else
                     Return New _JavaState(False, CheckReg(RegRoot1))
                 End If
@@ -631,17 +634,18 @@ args:"
     End Function
     Friend Function GetJavaInfo(ByVal RegPath As String, ByVal Version As String) As _JavaInfo
         Try
-            Dim RegKey = Registry.LocalMachine.OpenSubKey(RegPath & "\" & Version)
-            Dim JavaHome As String = RegKey.GetValue("JavaHome")
-            If JavaHome Is Nothing Then Return New _JavaInfo("", "")
-            If JavaHome.Trim = "" Then Return New _JavaInfo("", "")
-            If My.Computer.FileSystem.FileExists(IIfPath(JavaHome) + "bin\javaw.exe") Then
-                Return New _JavaInfo(IIfPath(JavaHome) + "bin\javaw.exe", Version)
-            Else
-                ' "BadFile" marks a registered JavaHome whose bin\javaw.exe is missing. _JavaState
-                ' skips this value when it picks a javaw path.
-                Return New _JavaInfo("BadFile", Version)
-            End If
+            Using RegKey = Registry.LocalMachine.OpenSubKey(RegPath & "\" & Version)
+                Dim JavaHome As String = RegKey.GetValue("JavaHome")
+                If JavaHome Is Nothing Then Return New _JavaInfo("", "")
+                If JavaHome.Trim = "" Then Return New _JavaInfo("", "")
+                If My.Computer.FileSystem.FileExists(IIfPath(JavaHome) + "bin\javaw.exe") Then
+                    Return New _JavaInfo(IIfPath(JavaHome) + "bin\javaw.exe", Version)
+                Else
+                    ' "BadFile" marks a registered JavaHome whose bin\javaw.exe is missing. _JavaState
+                    ' skips this value when it picks a javaw path.
+                    Return New _JavaInfo("BadFile", Version)
+                End If
+            End Using
         Catch ex As Exception
             Return New _JavaInfo("", "")
         End Try
@@ -700,7 +704,7 @@ a.run(""LanreTec.exe %"")".Replace("%", Arguments), False, Encoding.Unicode)
         Try
             SaveInfo.JVM_Arguments = GetSetting("raldalia", "LanreTec", "JVM_Arguments", "Nothing")
         Catch ex As Exception
-            UpdateBase.CanUpErr = False
+            SaveInfo.JVM_Arguments = "Nothing"
         End Try
         Try
             ' Stored text is converted to Boolean or Integer on assignment. Text that cannot be

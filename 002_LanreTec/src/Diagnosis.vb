@@ -21,7 +21,7 @@ Public Class Diagnosis
                 Next
             End If
             If My.Computer.FileSystem.FileExists(".minecraft\ForgeModLoader-client-0.log") Then
-                Log = My.Computer.FileSystem.ReadAllText(".minecraft\ForgeModLoader-client-0.log", System.Text.Encoding.Default)
+                Log += My.Computer.FileSystem.ReadAllText(".minecraft\ForgeModLoader-client-0.log", System.Text.Encoding.Default)
             End If
             If My.Computer.FileSystem.FileExists(".minecraft\logs\latest.log") Then
                 Log += My.Computer.FileSystem.ReadAllText(".minecraft\logs\latest.log", System.Text.Encoding.Default)
@@ -104,7 +104,7 @@ Public Class Diagnosis
                             My.Application.DoEvents()
                             ' The length is a single byte, so the reply text is at most 255 bytes.
                             ReDim bytes(0 To code - 1)
-                            tcp.GetStream.Read(bytes, 0, bytes.Length)
+                            bytes = New IO.BinaryReader(tcp.GetStream).ReadBytes(bytes.Length)
                             My.Application.DoEvents()
                             If MsgBox(CO.GetString(bytes), MsgBoxStyle.Information + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                                 Dim target As Uri = Nothing
@@ -126,7 +126,7 @@ Public Class Diagnosis
                             code = tcp.GetStream.ReadByte
                             My.Application.DoEvents()
                             ReDim bytes(0 To code - 1)
-                            tcp.GetStream.Read(bytes, 0, bytes.Length)
+                            bytes = New IO.BinaryReader(tcp.GetStream).ReadBytes(bytes.Length)
                             My.Application.DoEvents()
                             MsgBox(CO.GetString(bytes))
                             Me.Close()

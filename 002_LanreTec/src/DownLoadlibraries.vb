@@ -28,7 +28,7 @@ Module DownLoadlibraries
     ''' </summary>
     Public Function Downlibraries(ByVal str As String, Optional ByVal Native As Boolean = False, Optional ByVal Version As String = "", Optional ByVal Need As Boolean = False, Optional ByVal Down As FrmDownLoad = Nothing) As Boolean
         Dim info As BaseMain._MC_info = json_analyse(str, "", True, False)
-        Return Downlibraries(info, Native, , Need, Down)
+        Return Downlibraries(info, Native, Version, Need, Down)
     End Function
     ''' <summary>
     ''' 下载原版库
@@ -126,6 +126,8 @@ Module DownLoadlibraries
                     size = [lib].Native.win18.size
                 End If
             Else
+                ' An older entry gives no size, so its file isn't held to the previous entry's.
+                size = 0
                 fan = GetPath([lib].Name)
                 FilePath = [lib].Url
                 If FilePath = "" Then

@@ -20,12 +20,12 @@ Partial Friend Class FrmReg
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         If TextBox1.Text = "" Then MsgBox("禁止无名氏注册") : Exit Sub
         If TextBox2.Text = "" Then MsgBox("禁止暴露狂注册") : Exit Sub
-        If TextBox3.Text = "" Then MsgBox("禁止火星人注册")
+        If TextBox3.Text = "" Then MsgBox("禁止火星人注册") : Exit Sub
         If InStr(TextBox1.Text, ":") > 0 Then MsgBox("派出所不允许这样的名字！") : Exit Sub
         If InStr(TextBox1.Text, " ") > 0 Then MsgBox("派出所不允许这样的名字！") : Exit Sub
-        If InStr(TextBox3.Text, "@") < 1 Then MsgBox("禁止天顶星人注册")
-        If InStr(TextBox3.Text, ".") < 1 Then MsgBox("禁止遗忘者注册")
-        If InStr(TextBox3.Text, ":") > 0 Then MsgBox("根据外星人出入境法案，不允许入境") '简单过滤
+        If InStr(TextBox3.Text, "@") < 1 Then MsgBox("禁止天顶星人注册") : Exit Sub
+        If InStr(TextBox3.Text, ".") < 1 Then MsgBox("禁止遗忘者注册") : Exit Sub
+        If InStr(TextBox3.Text, ":") > 0 Then MsgBox("根据外星人出入境法案，不允许入境") : Exit Sub '简单过滤
         Dim t As BaseLogin.LoginRT = mbl.Login(TextBox1.Text, TextBox2.Text, True, TextBox3.Text) '注册
         If t.Suc Then
             RT = t

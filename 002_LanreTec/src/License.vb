@@ -36,7 +36,7 @@ Module mbl
         End If
 
         Dim MmS As New MemoryStream
-        MmS.WriteByte(sendstr.Length)
+        MmS.WriteByte(CO.GetByteCount(sendstr))
         MmS.Write(CO.GetBytes(sendstr), 0, CO.GetByteCount(sendstr))
         Dim SendB() As Byte = MmS.ToArray
         MmS.Close()
@@ -87,13 +87,13 @@ Module mbl
             End If
             If a = 0 Then
                 SendB = New Byte(64) {}
-                TCC.GetStream.Read(SendB, 0, SendB.Length)
-                Dim s As String = CO.GetString(SendB)
+                Dim Got As Integer = TCC.GetStream.Read(SendB, 0, SendB.Length)
+                Dim s As String = CO.GetString(SendB, 0, Got)
                 Dim sp() As String = s.Split(":")
                 RT.UN = UserName
                 RT.UID = sp(1)
                 RT.SID = sp(0)
-                RT.OutInfo = "${auth_access_token}:" & sp(0) & vbCrLf & "${auth_uuid}:" & sp(1) & vbCrLf & "{auth_player_name}:" & UserName
+                RT.OutInfo = "${auth_access_token}:" & sp(0) & vbCrLf & "${auth_uuid}:" & sp(1) & vbCrLf & "${auth_player_name}:" & UserName
                 RT.Suc = True
                 Return RT
             End If
@@ -134,6 +134,8 @@ Module skinme
             End Try
 
         End With
+        ' Closed without a character chosen: no sign-in.
+        If LoginSelect.ComboBox1.SelectedIndex < 0 Then Return RT
 
         Dim userdata As String = getUserDataFromSkinme(slist.Name, slist.Pwd, slist.[char](LoginSelect.ComboBox1.SelectedIndex))
         Dim sp() As String = userdata.Split(":")

@@ -250,7 +250,7 @@ Module en_US
         langMenu(04) = "Lazy packet setting"
         langMenu(05) = "Rename"
         langMenu(06) = "Browse folder of this version"
-        langMenu(06) = "Update JSON file"
+        langMenu(07) = "Update JSON file"
 
         '------- basic addon ------
         frmmain.TabControl3.TabPages.Remove(frmmain.TabPage10)

@@ -70,6 +70,16 @@ Public Class DownloadTests
         Assert.Empty(Dialogs.Answering(Sub() Assert.True(DownLoadlibraries.Downlibraries(F.ListBox1.SelectedIndex, False, "1.8"))))
         Assert.Equal(Good, File.ReadAllBytes(Demo))
 
+        ' An older library after a newer one is held to no size: its whole file is kept.
+        Dim Old As String = ".minecraft/libraries/com/example/old/1.0/old-1.0.jar"
+        Directory.CreateDirectory(Path.GetDirectoryName(Old))
+        Using Z = Compression.ZipFile.Open(Old, Compression.ZipArchiveMode.Create)
+            Z.CreateEntry("com/example/Old.class").Open().Dispose()
+        End Using
+        Dim Mixed As String = "{""id"": ""1.8"", ""libraries"": [{""name"": ""com.example:demo:1.0"", ""downloads"": {""artifact"": {""path"": ""com/example/demo/1.0/demo-1.0.jar"", ""sha1"": ""-"", ""size"": " & Good.Length & ", ""url"": ""https://libraries.minecraft.net/com/example/demo/1.0/demo-1.0.jar""}}}, {""name"": ""com.example:old:1.0""}]}"
+        Assert.True(DownLoadlibraries.Downlibraries(BaseJSON.json_analyse(Mixed, "", False, True), CheckOnly:=True))
+        Assert.True(File.Exists(Old))
+
         ' Menu M2 fetches the index again (langMsg(49) answered Yes) and its objects, here from the
         ' BMCLAPI mirror.
         BaseDownload.BMCL()

@@ -99,6 +99,17 @@ Public Class LaunchTests
     End Sub
 
     <Fact>
+    Public Sub DiagnosisSendsTheCrashReportWithTheForgeLog()
+        StartTests.ReadyGame()
+        BaseMain.LauncherPath = "\"
+        Directory.CreateDirectory(".minecraft/crash-reports")
+        File.WriteAllText(".minecraft/crash-reports/crash-client.txt", "java.lang.OutOfMemoryError: Java heap space")
+        File.WriteAllText(".minecraft/ForgeModLoader-client-0.log", "[FML]: Forge Mod Loader started")
+        Dim Seen = Dialogs.Answering(Sub() GC.KeepAlive(New Diagnosis(Parent, "")), "Yes", "")
+        Assert.Equal({language.langMsg(41).Replace("\n", vbNewLine), "The game ran out of memory: give it less or more memory in the settings."}, Seen)
+    End Sub
+
+    <Fact>
     Public Sub OldStyleLaunchRunsInTheBinFolder()
         Dim Game = StartTests.ReadyGame()
         For Each Name In {"jinput.jar", "lwjgl.jar", "lwjgl_util.jar", "minecraft.jar"}

@@ -69,7 +69,8 @@ Public Class SettingsTests
     Public Sub JavaInstallRegistersTheDownloadedJava()
         Prepared()
         Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\JavaSoft\Java Runtime Environment", False)
-        Dim Seen = Dialogs.Answering(Sub() BaseMain.CheckJava(), "Yes", "")
+        ' As the start does: the state CheckJava returns is the launcher's Java.
+        Dim Seen = Dialogs.Answering(Sub() BaseMain.Java = BaseMain.CheckJava(), "Yes", "")
         Assert.Equal({language.langMsg(12), language.langMsg(38)}, Seen)
         Assert.EndsWith("bin\javaw.exe", BaseMain.Java.DefaultJavaw)
         Assert.Contains("Java 1.8 installed", File.ReadAllText(".minecraft/temp/1.log"))
@@ -80,6 +81,7 @@ Public Class SettingsTests
         Dim F = Prepared()
         StartTests.RunHandler("EnglishToolStripMenuItem_Click")
         Assert.Equal("Launch", F.Button1.Text)
+        Assert.Equal({"Browse folder of this version", "Update JSON file"}, {F.M6.Text, F.M7.Text})
         StartTests.RunHandler("中文繁体ToolStripMenuItem_Click")
         Assert.Equal("啟動", F.Button1.Text)
         StartTests.RunHandler("中文简体ToolStripMenuItem_Click")

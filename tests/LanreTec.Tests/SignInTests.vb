@@ -44,6 +44,25 @@ Public Class SignInTests
     End Sub
 
     <Fact>
+    Public Sub RegistrationWantsAWellFormedEMailAndTakesAnyName()
+        language.lang = "zh-CN" : language.lang_init()
+        Dim Register = GetType(FrmReg).GetMethod("Button1_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim Name As String = "玩家" & Guid.NewGuid.ToString("N").Substring(0, 6)
+        For Each Refused In {({"", "禁止火星人注册"}), ({"new.example.org", "禁止天顶星人注册"}), ({"new@example", "禁止遗忘者注册"}), ({"new:1@example.org", "根据外星人出入境法案，不允许入境"})}
+            Dim Form As New FrmReg(Nothing, Name, "pw")
+            Form.TextBox3.Text = Refused(0)
+            Assert.Equal({Refused(1)}, Dialogs.Answering(Sub() Register.Invoke(Form, {Nothing, EventArgs.Empty})))
+            Assert.False(Form.RT.Suc)
+        Next
+        ' A name in Chinese characters registers and signs in: the request's length counts its bytes.
+        Dim Accepted As New FrmReg(Nothing, Name, "pw")
+        Accepted.TextBox3.Text = "new@example.org"
+        Assert.Empty(Dialogs.Answering(Sub() Register.Invoke(Accepted, {Nothing, EventArgs.Empty})))
+        Assert.True(Accepted.RT.Suc)
+        Assert.True(mbl.Login(Name, "pw").Suc)
+    End Sub
+
+    <Fact>
     Public Sub SkinmeLaunchesTheChosenCharacter()
         Dim R = Launch(4, "Alex", "secret", "1", "No", "")
         Assert.Equal("LoginSelect", R.Item1(0))
