@@ -51,8 +51,9 @@ Module BaseLauncher
         Try
             tP.Start()
             ' "javaw.exe" does not contain "java.exe", so only console Java blocks until the game
-            ' exits.
+            ' exits. Its error stream is read meanwhile, so that a full pipe doesn't stop the game.
             If InStr(JavaCMD, "java.exe", CompareMethod.Text) > 0 Then
+                ERR = tP.StandardError.ReadToEnd
                 tP.WaitForExit()
             ElseIf IO.Path.DirectorySeparatorChar = "/"c Then
                 ' Mono doesn't wait for input idle; a game that can't start has ended by then.
@@ -61,21 +62,22 @@ Module BaseLauncher
                 tP.WaitForInputIdle(10000)
             End If
             If tP.HasExited Then
-                ERR = tP.StandardError.ReadToEnd
+                ERR &= tP.StandardError.ReadToEnd
             Else
-                If tP.TotalProcessorTime.Milliseconds > 5000 Then
+                If tP.TotalProcessorTime.TotalMilliseconds > 5000 Then
                     Save_Setting()
                     Process.GetCurrentProcess.Kill()
                 End If
                 ' 41943040 bytes is 40 × 1024 × 1024, or 40 MiB. Below it the start counts as
                 ' failed; otherwise it counts as running.
                 If tP.PrivateMemorySize64 < 41943040 Then
-                    ERR = tP.StandardError.ReadToEnd
                     Try
                         tP.Kill()
                     Catch ex As Exception
 
                     End Try
+                    ' Read once the game is ended, as its error stream ends only then.
+                    ERR = tP.StandardError.ReadToEnd
                     If ERR = "" Then
                         MsgBox(langMsg(22))
                         Return False

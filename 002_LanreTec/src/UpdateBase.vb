@@ -177,6 +177,8 @@ Module UpdateBase
                                     End Sub)
         tstd.Start()
         tsta.Start()
+        tstb.Start()
+        tstc.Start()
         Dim uic As New Threading.Thread(AddressOf InfoBase.init)
         uic.Start()
         CMsg()

@@ -99,6 +99,34 @@ Public Class LaunchTests
     End Sub
 
     <Fact>
+    Public Sub TheGameErrorStreamIsReadWithoutWaitingOnTheGame()
+        Dim Game = StartTests.ReadyGame()
+        Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
+        Dim Java = Path.Combine(Game, "jre", "bin")
+        Try
+            ' Console Java whose game writes 100 KB to its error stream, then ends (or is ended after 20 s).
+            StartTests.Main().CheckBox3.Checked = True
+            Script(Path.Combine(Java, "java.exe"), "timeout 20 sh -c 'yes game log line | head -c 100000 >&2'; exit 1")
+            Dim Clock = Stopwatch.StartNew()
+            Assert.Equal({language.langMsg(41).Replace("\n", vbNewLine), "Diagnosis"}, StartTests.Launch("1.8", "Steve", "", 0, "1024", "No", ""))
+            Assert.InRange(Clock.ElapsedMilliseconds, 0, 15000)
+            ' A game that stays up small, with an error: it is ended, then its error stream read.
+            StartTests.Main().CheckBox3.Checked = False
+            Script(Path.Combine(Java, "javaw.exe"), "echo 'game error' >&2; exec sleep 20")
+            Clock.Restart()
+            Assert.Equal({language.langMsg(41).Replace("\n", vbNewLine), "Diagnosis"}, StartTests.Launch("1.8", "Steve", "", 0, "1024", "No", ""))
+            Assert.InRange(Clock.ElapsedMilliseconds, 0, 15000)
+        Finally
+            StartTests.Main().CheckBox3.Checked = False
+        End Try
+    End Sub
+
+    Private Shared Sub Script(Name As String, Body As String)
+        File.WriteAllText(Name, "#!/bin/sh" & vbLf & Body & vbLf)
+        Process.Start("chmod", "+x " & Name).WaitForExit()
+    End Sub
+
+    <Fact>
     Public Sub DiagnosisSendsTheCrashReportWithTheForgeLog()
         StartTests.ReadyGame()
         BaseMain.LauncherPath = "\"

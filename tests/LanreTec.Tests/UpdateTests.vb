@@ -50,6 +50,18 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
+    Public Sub UpdateCheckAsksTheOtherHostsWhenTheFirstDoesNotResolve()
+        Dim Hosts As String = File.ReadAllText("/etc/hosts")
+        Try
+            File.WriteAllText("/etc/hosts", Hosts.Replace(" update1.launcher.example", ""))
+            Check()
+            Assert.True(BaseMain.UpdateInfo.NeedUpdate)
+        Finally
+            File.WriteAllText("/etc/hosts", Hosts)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NoNewerOfferGivesTheZeroReply()
         Dim Offers As String = File.ReadAllText(Path.Combine(Data, "update.txt"))
         Try
