@@ -97,7 +97,7 @@ Module Module1
                 Console.WriteLine("正在进行正版登陆验证")
                 Dim result As String
                 Dim words() As String
-                result = http_post("http://login.minecraft.net", CO.GetBytes("user=" + UN + "&password=" + CO.GetString(t) + "&version=14"), 1)
+                result = http_post("https://login.minecraft.net", CO.GetBytes("user=" + UN + "&password=" + CO.GetString(t) + "&version=14"), 1)
                 words = result.Split(Chr(58))
                 If UBound(words) <> 5 Then
                     MsgBox("登录失败" + vbNewLine + result)
@@ -204,6 +204,7 @@ SG:
             myHttpWebRequest.ContentLength = text.Length
             Dim requestStream As System.IO.Stream = myHttpWebRequest.GetRequestStream()
             requestStream.Write(text, 0, text.Length)
+            requestStream.Close()
             Dim response As WebResponse = myHttpWebRequest.GetResponse()
             If mode = 1 Then
                 Dim gzip As New GZipStream(response.GetResponseStream, CompressionMode.Decompress)
@@ -218,11 +219,13 @@ SG:
                 Loop
                 Dim Sr As String
                 Sr = CO.GetString(s1.ToArray)
+                response.Close()
                 Return Sr
             Else
                 Dim B(2) As Byte
                 Dim S As IAsyncResult = response.GetResponseStream.BeginRead(B, 0, 3, Nothing, Nothing)
                 response.GetResponseStream.EndRead(S)
+                response.Close()
                 Return CO.GetString(B)
             End If
         Catch e As System.Net.WebException

@@ -47,9 +47,9 @@ Module skinme
         Dim wc As New WebClient()
         Try
             If c = "none" Then
-                Return wc.DownloadString("http://www.skinme.cc/api/login.php?user=" + user + "&hash=" + pwd)
+                Return wc.DownloadString("https://www.skinme.cc/api/login.php?user=" + Uri.EscapeDataString(user) + "&hash=" + Uri.EscapeDataString(pwd))
             Else
-                Return wc.DownloadString("http://www.skinme.cc/api/login.php?user=" + user + "&hash=" + pwd + "&char=" + c)
+                Return wc.DownloadString("https://www.skinme.cc/api/login.php?user=" + Uri.EscapeDataString(user) + "&hash=" + Uri.EscapeDataString(pwd) + "&char=" + Uri.EscapeDataString(c))
             End If
         Catch ex As Exception
             MsgBox("登陆失败！请检查网络！")

@@ -39,15 +39,15 @@ Public Class Addon
             Case LoginType.MCBNLogin
                 buf = LanreTec.MCBNLogin.Login(UserName, Password)
         End Select
-        ' Only SID, Suc, UID, UN and Client_identifier are copied into the result, so PN and
-        ' OutInfo stay unset in what the add-on receives.
+        ' Only SID, Suc, UID, UN, Client_identifier and OutInfo are copied into the result, so PN
+        ' stays unset in what the add-on receives.
         Dim b As LoginInfo : b = Nothing
         b.SID = buf.SID
         b.Suc = buf.Suc
         b.UID = buf.UID
         b.UN = buf.UN
         b.Client_identifier = buf.Client_identifier
-        buf.OutInfo = buf.OutInfo
+        b.OutInfo = buf.OutInfo
         Return b
     End Function
     Public Function Unzip(ByVal FileName As String, ByVal Target As String) As Boolean

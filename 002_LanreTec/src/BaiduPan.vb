@@ -29,8 +29,11 @@ Module BaiduPan
                 End If
                 Try
                     .BackgroundWorker1.ReportProgress(-1, language.langUI(25).Replace("%1", .FileName))
-                    ClsUnzip.Unzip(.FileName, ".\Addon\Update\", ClsZip.Mode.Unzip)
-                    MsgQ.Enqueue(New MsgBox_(.FileName & language.langMsg(57), Down))
+                    If ClsUnzip.Unzip(.FileName, ".\Addon\Update\", ClsZip.Mode.Unzip) Then
+                        MsgQ.Enqueue(New MsgBox_(.FileName & language.langMsg(57), Down))
+                    Else
+                        MsgQ.Enqueue(New MsgBox_(language.langMsg(24).Replace("%1", .FileName), Down))
+                    End If
                 Catch ex As Exception
                     MsgQ.Enqueue(New MsgBox_(ex.Message, Down))
                 End Try
@@ -38,8 +41,11 @@ Module BaiduPan
             Else
                 If Right(.FileName, 4).ToLower = ".zip" Then
                     .BackgroundWorker1.ReportProgress(-1, language.langUI(25).Replace("%1", .FileName))
-                    ClsUnzip.Unzip(.FileName, ".\.minecraft\", ClsZip.Mode.Unzip)
-                    MsgQ.Enqueue(New MsgBox_(.FileName & language.langMsg(57), Down))
+                    If ClsUnzip.Unzip(.FileName, ".\.minecraft\", ClsZip.Mode.Unzip) Then
+                        MsgQ.Enqueue(New MsgBox_(.FileName & language.langMsg(57), Down))
+                    Else
+                        MsgQ.Enqueue(New MsgBox_(language.langMsg(24).Replace("%1", .FileName), Down))
+                    End If
                 End If
             End If
         End With

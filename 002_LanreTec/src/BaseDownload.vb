@@ -9,8 +9,8 @@ Module BaseDownload
     Private Const BMCL_V As String = "http://s3.amazonaws.com/Minecraft.Download/versions/"
     Private Const BMCL_I As String = "http://bmclapi2.bangbang93.com/indexes/"
     Private Const BMCL_R As String = "http://bmclapi2.bangbang93.com/assets/"
-    Private Const BMCL_L As String = "http://bmclapi2.bangbang93.com/libraries/"
-    Friend Const BMCL_F As String = "http://bmclapi2.bangbang93.com/maven/"
+    Private Const BMCL_L As String = "https://bmclapi2.bangbang93.com/libraries/"
+    Friend Const BMCL_F As String = "https://bmclapi2.bangbang93.com/maven/"
 
     Friend NewOfficalUrl As String
     Friend VersionUrl As String

@@ -145,7 +145,9 @@ Module BaseJSON
                                         With .Values(i).Arrays.Values(j).Objects
                                             Dim jsonval As JSON.JSONValue
                                             Dim nativeval As JSON.JSONValue
-                                            retval.libraries(j).serverreq = True
+                                            ' Set once per library, before its first key, so a
+                                            ' "serverreq" read from any key position stays.
+                                            If ii = 0 Then retval.libraries(j).serverreq = True
                                             Select Case .Strings(ii)
                                                 Case "name"
                                                     retval.libraries(j).Name = .Values(ii).Strings

@@ -137,7 +137,7 @@ Module DownLoadlibraries
                 End If
                 If InStr([lib].Name, "net.minecraftforge:forge") > 0 Then
                     If BaseMain.BMCLAPI Then
-                        FilePath = "http://bmclapi2.bangbang93.com/maven/"
+                        FilePath = "https://bmclapi2.bangbang93.com/maven/"
                         FilePath = FilePath & Replace(fan, "\", "/")
                     Else
                         ' For forge the main jar name gets "-universal", e.g. "forge-1.jar"
@@ -146,7 +146,7 @@ Module DownLoadlibraries
                     End If
                 Else
                     If BaseMain.BMCLAPI AndAlso [lib].Url = "http://files.minecraftforge.net/maven/" Then
-                        FilePath = "http://bmclapi2.bangbang93.com/maven/"
+                        FilePath = "https://bmclapi2.bangbang93.com/maven/"
                     End If
                     If [lib].Native.Is Then
                         ' If the processor state is Err, 64 is used for ${arch}. For example,

@@ -13,7 +13,7 @@ Public Class ForgeInstaller
     Private MC As Int64
     Friend Init_0 As HttpOK
     Private M_Click As EventHandler
-    Private ForgeDownloadBase As String = "http://files.minecraftforge.net/maven/net/minecraftforge/forge/%1/forge-%2-installer.jar"
+    Private ForgeDownloadBase As String = "https://files.minecraftforge.net/maven/net/minecraftforge/forge/%1/forge-%2-installer.jar"
     Private AdvUrls As List(Of String)
 
     Private VFG As HttpOK2

@@ -301,13 +301,14 @@ NewDowStart:
                         BackgroundWorker1.ReportProgress(-1, language.langUI(25).Replace("%1", "libraries"))
                         Dim A As New Text.StringBuilder
                         Dim Java As String = ""
-                        ' Without Java the loop ends here, so the rest of the queue is not
-                        ' downloaded.
+                        ' Without Java the download is aborted here, so the rest of the queue is
+                        ' not downloaded and DownAfter doesn't run.
                         Select Case BaseMain.Java.ToString
                             Case "None"
                                 MsgBox(language.langMsg(70))
                                 DownJava()
                                 Down.AbortDownloadFile()
+                                Abort()
                                 Exit While
                             Case Else
                                 Java = BaseMain.Java.DefaultJavaw
@@ -333,15 +334,17 @@ NewDowStart:
                         End With
 
                         p.Start()
+                        ' Both streams are read while Java runs, so that a full pipe can't stop it.
+                        Dim ErrText = p.StandardError.ReadToEndAsync(), OutText = p.StandardOutput.ReadToEndAsync()
                         While True
                             Threading.Thread.Sleep(1)
                             If p.HasExited Then
-                                t = p.StandardError.ReadToEnd()
+                                t = ErrText.Result
                                 If t <> "" Then
                                     MsgQ.Enqueue(New MsgBox_(t, Me))
                                     Abort()
                                 End If
-                                t = p.StandardOutput.ReadToEnd()
+                                t = OutText.Result
                                 If InStr(t, "Unpacking failed, signature missing", CompareMethod.Text) > 0 Then
                                     MsgQ.Enqueue(New MsgBox_(t, Me))
                                     Abort()
@@ -352,6 +355,7 @@ NewDowStart:
                             ' process, not time waited.
                             If p.TotalProcessorTime.TotalMilliseconds > 120000 Then
                                 MsgQ.Enqueue(New MsgBox_(language.langMsg(25), Me))
+                                p.Kill()
                                 Exit While
                             End If
                         End While
@@ -374,7 +378,7 @@ NewDowStart:
                     P2 = ""
                 Else
                     P1 = LastDown.Split(";")(0)
-                    P2 = LastDown.Replace(P1 & ";", "")
+                    P2 = Mid(LastDown, Len(P1) + 2)
                     LastDown = P1
                 End If
                 BackgroundWorker1.ReportProgress(-1, language.langUI(22).Replace("%1", LastDown))

@@ -215,13 +215,13 @@ Partial Class Frmmain
                         ListBox2.Items.Add(UpdateInfo.UpdateInfo(a).NewVersion)
                         If UpdateInfo.UpdateInfo(a).VersionType >= 128 Then
                             LabUpdate.Text = langUI(49) 'Alpha.发现新版本"
-                            Text = Text & " " & LabUpdate.Text
+                            If a = 0 Then Text = Text & " " & LabUpdate.Text
                             LabUpdate.Location = New Point(TabPage1.Width - LabUpdate.Width - 5, LabUpdate.Location.Y)
                             LabUpdate.ForeColor = Color.Red
                             LabUpdate.Visible = True
                         Else
                             LabUpdate.Text = langUI(49) '发现新版本"
-                            Text = Text & " " & LabUpdate.Text
+                            If a = 0 Then Text = Text & " " & LabUpdate.Text
                             LabUpdate.Location = New Point(TabPage1.Width - LabUpdate.Width - 5, LabUpdate.Location.Y)
                             LabUpdate.ForeColor = Color.Black
                             LabUpdate.Visible = True
@@ -315,7 +315,7 @@ Partial Class Frmmain
                 MsgBox(langMsg(65), vbCritical)
                 Exit Sub
             End If
-            If TextBox6.Text.Length > 256 Then
+            If TextBox5.Text.Length > 256 Then
                 MsgBox("请勿在此反馈超过256个字符")
                 Exit Sub
             End If
@@ -330,7 +330,7 @@ Partial Class Frmmain
             TimerLMsg.Enabled = 1
             sender.Enabled = 0
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -5,7 +5,7 @@ Module LegacyAuthenticationService
         rt.Suc = False
 
         'Request
-        Dim url As String = "http://login.minecraft.net"
+        Dim url As String = "https://login.minecraft.net"
         Dim res = BaseLogin.http_post(url, BaseMain.CO.GetBytes("user=" & Uri.EscapeDataString(If(user, "")) & "&password=" & Uri.EscapeDataString(If(password, "")) & "&version=14"), BaseLogin.Post_Type.Gzip)
 
         'Analyze

@@ -197,9 +197,9 @@ Module skinme
     Private Function getUserDataFromSkinme(ByVal user As String, ByVal pwd As String, Optional ByVal c As String = "none") As String
         Dim w As WebClient = New WebClient
         If c = "none" Then
-            Return w.DownloadString("http://www.skinme.cc/api/login.php?user=" & user & "&hash=" & pwd)
+            Return w.DownloadString("https://www.skinme.cc/api/login.php?user=" & Uri.EscapeDataString(user) & "&hash=" & Uri.EscapeDataString(pwd))
         Else
-            Return w.DownloadString("http://www.skinme.cc/api/login.php?user=" & user & "&hash=" & pwd & "&char=" & c)
+            Return w.DownloadString("https://www.skinme.cc/api/login.php?user=" & Uri.EscapeDataString(user) & "&hash=" & Uri.EscapeDataString(pwd) & "&char=" & Uri.EscapeDataString(c))
         End If
     End Function
 

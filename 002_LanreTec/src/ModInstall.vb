@@ -43,7 +43,7 @@ Module ModInstall
     Friend Sub InstallMod(ByVal Frm As VersionSelect)
         Try
             With Frm
-                If My.Computer.FileSystem.DirectoryExists(".minecraft\versions\" & .SelectedVersion & "\mods\") Then
+                If Not My.Computer.FileSystem.DirectoryExists(".minecraft\versions\" & .SelectedVersion & "\mods\") Then
                     My.Computer.FileSystem.CreateDirectory(".minecraft\versions\" & .SelectedVersion & "\mods\")
                 End If
                 ' Overwrite is True, so a mod of the same name in that version is replaced.

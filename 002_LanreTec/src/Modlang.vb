@@ -485,7 +485,7 @@ Module Modlang
         lang68 = "Refresh list"
         lang69 = "Deleting Unwanted Files"
         lang70 = "find a version of the main game of the file %1, whether to re-download?"
-        lang71 = "Incompatible startup information:% 1, please try to update the program or contact the author."
+        lang71 = "Incompatible startup information:%1, please try to update the program or contact the author."
 
         Frmmain.Label1.Text = "MC version of found"
         Frmmain.Label3.Text = "Memory Total Size"
@@ -506,7 +506,7 @@ Module Modlang
         Frmmain.RadioButton2.Text = "minelogin(ML)"
         Frmmain.RadioButton3.Text = "None"
         Frmmain.Label8.Text = "Password:"
-        Frmmain.Label6.Text = "Update MC"
+        Frmmain.Button6.Text = "Update MC"
         Frmmain.Button7.Text = "Import old mc"
         Frmmain.Button8.Text = "Help..."
         ' The same positional rule applies as in zh_CN: items 0 to 4 must exist and keep their

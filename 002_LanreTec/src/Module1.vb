@@ -89,7 +89,7 @@ Module Module1
                         Return "8"
 
                     Case Else
-                        Exit Select
+                        Return "future"
                 End Select
 
             Case Else
@@ -114,6 +114,7 @@ Module Module1
             req.ContentLength = text.Length
             Dim nStream As Stream = req.GetRequestStream()
             nStream.Write(text, 0, text.Length)
+            nStream.Close()
 
             Dim wb As WebResponse = req.GetResponse
 
@@ -134,6 +135,7 @@ Module Module1
                     memory_stream.Write(read_buffer, 0, read_len)
                 Loop
                 Dim wbvalue As String = CO.GetString(memory_stream.ToArray())
+                wb.Close()
                 Return wbvalue
             Else
                 Dim buf(2) As Byte
@@ -141,6 +143,7 @@ Module Module1
                 ar = wb.GetResponseStream.BeginRead(buf, 0, 3, Nothing, Nothing)
                 wb.GetResponseStream.EndRead(ar)
                 Dim wbvalue1 As String = CO.GetString(buf)
+                wb.Close()
                 Return wbvalue1
             End If
         Catch exc As WebException
@@ -480,7 +483,7 @@ Module Module1
     End Class
 #End Region
 #Region "Libraries_Download"
-    Public Function DownLib(LibPath As String, Optional url As String = "http://s3.amazonaws.com/Minecraft.Download/libraries/") As Boolean
+    Public Function DownLib(LibPath As String, Optional url As String = "https://s3.amazonaws.com/Minecraft.Download/libraries/") As Boolean
         Dim Parentdir As String = (My.Computer.FileSystem.GetDirectoryInfo(My.Computer.FileSystem.GetParentPath(LibPath)).Name) & "-" & (My.Computer.FileSystem.GetDirectoryInfo(LibPath).Name)
         LibPath = IIf(Microsoft.VisualBasic.Right$(LibPath, 1) = "\", LibPath, LibPath & "\") & Parentdir & ".jar"
         Dim DF As New DownloadFile()

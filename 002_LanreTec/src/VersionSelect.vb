@@ -25,7 +25,7 @@ Friend Class VersionSelect
             End If
             SelectedIndex = Listbox1.SelectedIndex
             SelectedVersion = Listbox1.SelectedItem
-            ButtonRun.Invoke(Me)
+            If ButtonRun IsNot Nothing Then ButtonRun.Invoke(Me)
             Me.Hide()
         Catch ex As Exception
             MsgBox(ex.Message)

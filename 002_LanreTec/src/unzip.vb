@@ -22,19 +22,20 @@ Module Unzip
 
         End Try
         If RarPath = "" Then Return UnzipBywin(Sources, FileNameFolder)
-        Dim p As New Process()
-        With p.StartInfo
-            ' RarPath must start with a quoted executable path; the text between the first two
-            ' quotes is run.
-            .FileName = (RarPath.Split(Chr(34)))(1)
-            .Arguments = ("x -y " + Chr(34) + mypath + Sources + Chr(34) + " " + Chr(34) + mypath + FileNameFolder + Chr(34))
-            .WindowStyle = ProcessWindowStyle.Normal
-        End With
-        p.Start()
-        ' Waits one second at most, so True may return before extraction finishes.
-        p.WaitForExit(1000)
+        Using p As New Process()
+            With p.StartInfo
+                ' RarPath must start with a quoted executable path; the text between the first two
+                ' quotes is run.
+                .FileName = (RarPath.Split(Chr(34)))(1)
+                .Arguments = ("x -y " + Chr(34) + mypath + Sources + Chr(34) + " " + Chr(34) + mypath + FileNameFolder + Chr(34))
+                .WindowStyle = ProcessWindowStyle.Normal
+            End With
+            p.Start()
+            ' Waits until the extraction ends; an exit code other than 0 is a failure.
+            p.WaitForExit()
 
-        Return True
+            Return p.ExitCode = 0
+        End Using
 
 
     End Function

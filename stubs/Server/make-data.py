@@ -102,7 +102,7 @@ put("optifine.net/downloadx", jar("optifine/OptiFineTweaker.class"))
 
 def text(name, lines):
     with open(os.path.join(data, name), "w", encoding="utf-8") as f: f.write("\n".join(lines) + "\n")
-text("users.txt", ["Steve secret Steve -", "Alex secret Alex,Kai -", "Nobody secret - -", "Streamer secret Streamer twitch-token-1"])
+text("users.txt", ["Steve secret Steve -", "Alex secret Alex,Kai -", "Nobody secret - -", "Streamer secret Streamer twitch-token-1", "Jo+Ann secret Jo -"])
 # Offers: version|type (128 and up: alpha)|file type (0 web page, 1 zip, 2 exe)|url|text.
 text("update.txt", ["9.0.1.0|0|1|http://main.raldalia.example:88/update/Update.zip|New launcher 9.0.1",
                     "9.0.1.1|0|2|http://main.raldalia.example:88/update/LanreTec.exe|New launcher 9.0.1.1 as an exe",

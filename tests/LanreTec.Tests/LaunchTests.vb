@@ -57,7 +57,7 @@ Public Class LaunchTests
         Directory.CreateDirectory(Path.GetDirectoryName(Stored))
         File.WriteAllBytes(Stored, StoredZip("lwjgl.dll", Text.Encoding.ASCII.GetBytes("stored lwjgl.dll")))
         Dim NewStyle As String = "{""id"": ""1.8"", ""libraries"": [{""downloads"": {""classifiers"": {""natives-windows"": {""path"": ""custom/lwjgl-natives.jar"", ""sha1"": ""-"", ""size"": 0, ""url"": ""https://libraries.minecraft.net/custom/lwjgl-natives.jar""}}}, " &
-            """name"": ""org.lwjgl.lwjgl:lwjgl-platform:2.9.4"", ""natives"": {""windows"": ""natives-windows""}, ""extract"": {""exclude"": [""META-INF/""]}}]}"
+            """name"": ""org.lwjgl.lwjgl:lwjgl-platform:2.9.4"", ""natives"": {""linux"": ""natives-linux"", ""windows"": ""natives-windows""}, ""extract"": {""exclude"": [""META-INF/""]}}]}"
         V = BaseJSON.json_analyse(NewStyle, "", False, True)
         Assert.True(BaseZip.UnzipNatives(V))
         Assert.Equal("stored lwjgl.dll", File.ReadAllText(Path.Combine(Game, ".minecraft", "Native", V.NativePath.TrimEnd("\"c), "lwjgl.dll")))

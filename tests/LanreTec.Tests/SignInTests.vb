@@ -67,5 +67,7 @@ Public Class SignInTests
         Dim R = Launch(4, "Alex", "secret", "1", "No", "")
         Assert.Equal("LoginSelect", R.Item1(0))
         Assert.Contains("--username Kai ", R.Item2)
+        ' A "+" in the name reaches skinme as it is.
+        Assert.Contains("--username Jo ", Launch(4, "Jo+Ann", "secret", "No", "").Item2)
     End Sub
 End Class
