@@ -171,7 +171,7 @@ Module BaseLauncher
                     j = ".\.minecraft\versions\" & MCInfo.inheritsFrom & "\" & MCInfo.inheritsFrom & ".json"
                     If Not My.Computer.FileSystem.FileExists(j) AndAlso Not NoDown Then
                         SelVersion = MCInfo.inheritsFrom
-                        DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/" & MCInfo.inheritsFrom & "/" & MCInfo.inheritsFrom & ".json", False)
+                        DownloadMC.Download("http://s3.amazonaws.com/Minecraft.Download/versions/" & MCInfo.inheritsFrom & "/" & MCInfo.inheritsFrom & ".json", False)
                     End If
                     MC_Info.Add(json_analyse(My.Computer.FileSystem.ReadAllText(j), j, True, False))
                     i = MC_Info.Count - 1

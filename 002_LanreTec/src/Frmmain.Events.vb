@@ -263,7 +263,7 @@ ReloadAddons:
     End Sub
 
     Private Sub M7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M7.Click
-        If DownloadMC.p(True, False) Then
+        If DownloadMC.Download(True, False) Then
             MsgBox(language.langMsg(44))
         Else
             MsgBox(language.langMsg(61).Replace("\n", vbCrLf))

@@ -156,7 +156,7 @@ Partial Class Frmmain
 
     Friend Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click '重装MC
         Button2.Enabled = False
-        If DownloadMC.p(TreeView1.Tag.ToString, False) Then TabControl1.SelectTab(0)
+        If DownloadMC.Download(TreeView1.Tag.ToString, False) Then TabControl1.SelectTab(0)
         Scan_MC()
         Button2.Enabled = True
     End Sub

@@ -9,7 +9,7 @@ Public Class ForgeTests
     Private Shared Function Prepared() As Frmmain
         Dim Game = StartTests.ReadyGame()
         Dim F = StartTests.Main()
-        Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
+        Assert.True(DownloadMC.Download("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
         BaseMain.MC_Info = New List(Of BaseMain._MC_info)
         F.Scan_MC()
         Return F

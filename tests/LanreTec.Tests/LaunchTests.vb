@@ -101,7 +101,7 @@ Public Class LaunchTests
     <Fact>
     Public Sub TheGameErrorStreamIsReadWithoutWaitingOnTheGame()
         Dim Game = StartTests.ReadyGame()
-        Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
+        Assert.True(DownloadMC.Download("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
         Dim Java = Path.Combine(Game, "jre", "bin")
         Try
             ' Console Java whose game writes 100 KB to its error stream, then ends (or is ended after 20 s).

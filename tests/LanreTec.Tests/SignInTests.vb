@@ -7,7 +7,7 @@ Public Class SignInTests
     Private Shared Function Launch(Mode As Integer, User As String, Password As String, ParamArray Answers() As String) As Tuple(Of List(Of String), String)
         StartTests.ReadyGame()
         StartTests.Main()
-        Assert.True(DownloadMC.p("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
+        Assert.True(DownloadMC.Download("http://s3.amazonaws.com/Minecraft.Download/versions/1.8/1.8.json", False))
         StartTests.BreakMainClass("1.8", "net.minecraft.client.main.Main")
         Dim Seen = StartTests.Launch("1.8", User, Password, Mode, "1024", Answers)
         Return Tuple.Create(Seen, If(File.Exists(".minecraft/java-standin.log"), File.ReadAllText(".minecraft/java-standin.log"), ""))
