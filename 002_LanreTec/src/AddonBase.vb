@@ -118,10 +118,10 @@ Friend Module AddonBase
             Addons.DLL(Addons.Count).[sub] = ""
             ' The public key token is rendered as two lowercase hex digits per byte, so an 8-byte
             ' token gives a 16-character Key.
-            Dim fqABKey() As Byte = b.GetName().GetPublicKeyToken()
+            Dim KeyToken() As Byte = b.GetName().GetPublicKeyToken()
             Dim sbCode As New System.Text.StringBuilder()
-            For fqABIndex As Integer = 0 To UBound(fqABKey)
-                sbCode.Append(fqABKey(fqABIndex).ToString("x2"))
+            For TokenIndex As Integer = 0 To UBound(KeyToken)
+                sbCode.Append(KeyToken(TokenIndex).ToString("x2"))
             Next
             Addons.DLL(Addons.Count).Key = sbCode.ToString
             ' Every type with a public method named Init is treated as an entry point. Several

@@ -11,19 +11,19 @@ Public Class ForgeInstaller
     Friend Delegate Sub HttpOK2(str As String, sender As ToolStripMenuItem)
     Private M() As ToolStripMenuItem
     Private MC As Int64
-    Friend Init_0 As HttpOK
+    Friend InitDelegate As HttpOK
     Private M_Click As EventHandler
     Private ForgeDownloadBase As String = "https://files.minecraftforge.net/maven/net/minecraftforge/forge/%1/forge-%2-installer.jar"
     Private AdvUrls As List(Of String)
 
-    Private VFG As HttpOK2
+    Private VersionForgeGetDelegate As HttpOK2
     Friend Sub Run(str As String, Run As HttpOK)
         Run.Invoke(str)
     End Sub
     Public Sub New()
         InitializeComponent()
-        Init_0 = AddressOf Init
-        VFG = AddressOf VersionForgeGet
+        InitDelegate = AddressOf Init
+        VersionForgeGetDelegate = AddressOf VersionForgeGet
         ReDim M(255)
         M_Click = New EventHandler(AddressOf VersionForgeGet)
         MC = -1
@@ -50,7 +50,7 @@ Public Class ForgeInstaller
                                              BaseMain.MsgQ.Enqueue(New BaseMain.MsgBox_(ex.Message, Nothing))
                                              H = Nothing
                                          End Try
-                                         Me.Invoke(Init_0, str)
+                                         Me.Invoke(InitDelegate, str)
                                      End Sub)
         t.Start()
         Button1.Visible = False
@@ -145,7 +145,7 @@ ForgeContinue2: Next
                                              BaseMain.MsgQ.Enqueue(New BaseMain.MsgBox_(ex.Message, Nothing))
                                          End Try
 
-                                         Me.Invoke(VFG, str, sender)
+                                         Me.Invoke(VersionForgeGetDelegate, str, sender)
                                      End Sub)
         t.Start()
     End Sub

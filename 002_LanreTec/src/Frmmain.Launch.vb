@@ -381,7 +381,7 @@ Partial Friend Class Frmmain
     End Sub
 
 
-    Private Sub TabContro_Selected(sender As System.Object, e As System.Windows.Forms.TabControlEventArgs) Handles TabControl1.Selected, TabControl3.Selected
+    Private Sub TabControl_Selected(sender As System.Object, e As System.Windows.Forms.TabControlEventArgs) Handles TabControl1.Selected, TabControl3.Selected
         Select Case TabControl1.SelectedIndex
             Case 0
                 ' Leaving for the main tab blanks every browser created so far before the

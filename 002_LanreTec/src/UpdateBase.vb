@@ -186,20 +186,20 @@ Module UpdateBase
     Sub CMsg()
     End Sub
     Sub UpMsg(Msg As String)
-        Dim TCP As New TcpClient, TCP2() As Byte
+        Dim TCP As New TcpClient, MsgBytes() As Byte
         Try
             If BaseMain.SaveInfo.GUID.ToLower = "nothing" Then BaseMain.SaveInfo.GUID = Guid.NewGuid.ToString
             If BaseMain.SaveInfo.GUID.ToLower = "" Then BaseMain.SaveInfo.GUID = Guid.NewGuid.ToString
             Dim mst As New IO.MemoryStream
-            TCP2 = BaseMain.CO.GetBytes("LMSG:MCBN:GUID:" & BaseMain.SaveInfo.GUID & ":" & BaseMain.SaveInfo.MsgID & ":" & My.Application.Info.Version.ToString & ":" & language.lang & ":" & Msg)
-            If TCP2.Length < 255 Then
-                mst.WriteByte(TCP2.Length + 1)
+            MsgBytes = BaseMain.CO.GetBytes("LMSG:MCBN:GUID:" & BaseMain.SaveInfo.GUID & ":" & BaseMain.SaveInfo.MsgID & ":" & My.Application.Info.Version.ToString & ":" & language.lang & ":" & Msg)
+            If MsgBytes.Length < 255 Then
+                mst.WriteByte(MsgBytes.Length + 1)
             Else
                 mst.WriteByte(0)
             End If
-            mst.Write(TCP2, 0, TCP2.Length)
+            mst.Write(MsgBytes, 0, MsgBytes.Length)
             mst.WriteByte(0)
-            TCP2 = mst.ToArray
+            MsgBytes = mst.ToArray
             mst.Close()
             TCP.SendTimeout = 5000
             TCP.ReceiveTimeout = 5000
@@ -208,7 +208,7 @@ Module UpdateBase
             TCP.Connect(BaseMain.UpdateURL, 8)
             TCP.GetStream.WriteTimeout = 5000
             TCP.GetStream.ReadTimeout = 5000
-            TCP.GetStream.Write(TCP2, 0, TCP2.Length)
+            TCP.GetStream.Write(MsgBytes, 0, MsgBytes.Length)
             BaseMain.SaveInfo.MsgID += 1
             BaseMain.Save_Setting()
         Catch ex As Exception
