@@ -237,9 +237,7 @@ Friend Module BaseMain
         Public V18 As Boolean
         Public artifact As Downloadsinfo
         Function Clone() As Libs
-            Dim c = MemberwiseClone()
-            If (c Is Nothing) Then Return Nothing
-            Return CType(c, Libs)
+            Return MemberwiseClone()
         End Function
     End Structure
     Friend Structure _JavaState

@@ -42,7 +42,6 @@ Module DownLoadlibraries
         Dim size As Long
         Dim Path As String
         Dim zip As ClsZip
-        Dim Zhenmei As Boolean = True
         ' The version jar is checked only when a version name is given and the jar field is
         ' present but empty.
         If Version <> "" Then
@@ -88,10 +87,9 @@ Module DownLoadlibraries
                         If [lib].rules.osname = OSPlat Then
                             Continue For
                         End If
-                    ' Zhenmei is always True, so this case handles allow rules: the library is
-                    ' kept only on the matching OS. Disallow rules above skip it on the matching
-                    ' OS.
-                    Case Zhenmei
+                    ' Allow rules keep the library only on the matching OS. Disallow rules above
+                    ' skip it on the matching OS.
+                    Case True
                         If [lib].rules.osname <> OSPlat Then
                             Continue For
                         End If

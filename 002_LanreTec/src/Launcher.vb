@@ -5,7 +5,6 @@ Imports System.Text
 Namespace LanreTec
 Module Launcher
     Public Sub Launcher(Index As Integer, Mem As String, UN As String, Version As String, Optional SID As String = "-", Optional Info As String = "", Optional Args As String = "", Optional MaxWindow As Boolean = False, Optional BestLogin As Boolean = False)
-        Dim b As Boolean = True
         Dim st As New StringBuilder '新建JAVA启动参数
         If Args = "" Then Args = MC_Info(Index).Args
         If Args = "" Then Args = Frmmain.TextBox4.Text  '获取启动参数
@@ -25,11 +24,11 @@ Module Launcher
 
         For Each tmp In MC_Info(Index).libraries
             If tmp.Native.Is = False Then
-                If tmp.rules.has AndAlso tmp.rules.has Then
+                If tmp.rules.has Then
                     Select Case tmp.rules.action
                         Case False
                             If tmp.rules.osname = OSPlat Then Continue For
-                        Case b
+                        Case True
                             If Not tmp.rules.osname = OSPlat Then Continue For
                     End Select
                 End If
