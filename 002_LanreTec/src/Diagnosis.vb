@@ -56,8 +56,8 @@ Public Class Diagnosis
             ListBox1.Items.Add(language.langUI(67))
             Dim tcp As New TcpClient
             ' Reads and writes each give up after 5 seconds.
-            tcp.ReceiveTimeout = 5000
-            tcp.SendTimeout = 5000
+            tcp.ReceiveTimeout = TimeOut
+            tcp.SendTimeout = TimeOut
             Try
                 tcp.Connect(UpdateURL, 8)
                 My.Application.DoEvents()

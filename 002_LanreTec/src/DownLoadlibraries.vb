@@ -135,7 +135,7 @@ Module DownLoadlibraries
                 End If
                 If InStr([lib].Name, "net.minecraftforge:forge") > 0 Then
                     If BaseMain.BMCLAPI Then
-                        FilePath = "https://bmclapi2.bangbang93.com/maven/"
+                        FilePath = BaseDownload.BMCL_F
                         FilePath = FilePath & Replace(fan, "\", "/")
                     Else
                         ' For forge the main jar name gets "-universal", e.g. "forge-1.jar"
@@ -144,7 +144,7 @@ Module DownLoadlibraries
                     End If
                 Else
                     If BaseMain.BMCLAPI AndAlso [lib].Url = "http://files.minecraftforge.net/maven/" Then
-                        FilePath = "https://bmclapi2.bangbang93.com/maven/"
+                        FilePath = BaseDownload.BMCL_F
                     End If
                     If [lib].Native.Is Then
                         ' If the processor state is Err, 64 is used for ${arch}. For example,

@@ -213,7 +213,7 @@ Partial Class Frmmain
                 If UpdateInfo.NeedUpdate Then
                     For a = 0 To UBound(UpdateInfo.UpdateInfo)
                         ListBox2.Items.Add(UpdateInfo.UpdateInfo(a).NewVersion)
-                        If UpdateInfo.UpdateInfo(a).VersionType >= 128 Then
+                        If UpdateInfo.UpdateInfo(a).VersionType >= VersionType.推荐版本 Then
                             LabUpdate.Text = langUI(49) 'Alpha.发现新版本"
                             If a = 0 Then Text = Text & " " & LabUpdate.Text
                             LabUpdate.Location = New Point(TabPage1.Width - LabUpdate.Width - 5, LabUpdate.Location.Y)
@@ -239,7 +239,7 @@ Partial Class Frmmain
     Private Sub LabUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LabUpdate.Click
         If LabUpdate.Text = langUI(69) Then
             If MsgBox(langMsg(53).Replace("\n", vbCrLf), vbYesNo) = MsgBoxResult.Yes Then
-                System.Diagnostics.Process.Start("http://www.mcbbs.net/thread-119479-1-1.html")
+                System.Diagnostics.Process.Start(BBS_Url)
             End If
         Else
             TabControl1.SelectTab(2)
@@ -421,7 +421,7 @@ Partial Class Frmmain
     End Sub
 
     Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
-        Process.Start("http://www.mcbbs.net/thread-119479-1-1.html")
+        Process.Start(BBS_Url)
     End Sub
 
     Private Sub ListBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox3.SelectedIndexChanged

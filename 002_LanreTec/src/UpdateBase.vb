@@ -201,13 +201,13 @@ Module UpdateBase
             mst.WriteByte(0)
             MsgBytes = mst.ToArray
             mst.Close()
-            TCP.SendTimeout = 5000
-            TCP.ReceiveTimeout = 5000
-            TCP.Client.ReceiveTimeout = 5000
-            TCP.Client.SendTimeout = 5000
+            TCP.SendTimeout = BaseMain.TimeOut
+            TCP.ReceiveTimeout = BaseMain.TimeOut
+            TCP.Client.ReceiveTimeout = BaseMain.TimeOut
+            TCP.Client.SendTimeout = BaseMain.TimeOut
             TCP.Connect(BaseMain.UpdateURL, 8)
-            TCP.GetStream.WriteTimeout = 5000
-            TCP.GetStream.ReadTimeout = 5000
+            TCP.GetStream.WriteTimeout = BaseMain.TimeOut
+            TCP.GetStream.ReadTimeout = BaseMain.TimeOut
             TCP.GetStream.Write(MsgBytes, 0, MsgBytes.Length)
             BaseMain.SaveInfo.MsgID += 1
             BaseMain.Save_Setting()
@@ -230,15 +230,15 @@ Module UpdateBase
                                            Try
                                                Dim ar As IAsyncResult = TCP2.BeginConnect(BaseMain.UpdateURL, 8, Nothing, Nothing)
                                                Dim wh As Threading.WaitHandle = ar.AsyncWaitHandle
-                                               If wh.WaitOne(5000, False) Then
+                                               If wh.WaitOne(BaseMain.TimeOut, False) Then
                                                    TCP2.EndConnect(ar)
                                                Else
                                                    wh.Close()
                                                    Exit Sub
                                                End If
-                                               TCP2.SendTimeout = 5000
+                                               TCP2.SendTimeout = BaseMain.TimeOut
                                                TCP2.GetStream.WriteByte(0)
-                                               TCP2.GetStream.WriteTimeout = 5000
+                                               TCP2.GetStream.WriteTimeout = BaseMain.TimeOut
                                                TCP2.GetStream.Write(bytel, 0, bytel.Length)
                                            Catch ex As Exception
                                            Finally

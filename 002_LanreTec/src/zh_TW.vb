@@ -9,30 +9,30 @@ Module zh_TW
         ' is never converted.
         Dim i = 1
         While i <= 12
-            Conv.Convert(langNet(i), 512)
+            Conv.Convert(langNet(i), VbStrConv.TraditionalChinese)
             i += 1
         End While
         i = 1
         While i <= 5
-            Conv.Convert(langBase(i), 512)
+            Conv.Convert(langBase(i), VbStrConv.TraditionalChinese)
             i += 1
         End While
         i = 1
         While i <= 100
-            Conv.Convert(langUI(i), 512)
+            Conv.Convert(langUI(i), VbStrConv.TraditionalChinese)
             i += 1
         End While
         i = 1
         While i <= 80
-            Conv.Convert(langMsg(i), 512)
+            Conv.Convert(langMsg(i), VbStrConv.TraditionalChinese)
             i += 1
         End While
         i = 0
         While i <= 10
-            Conv.Convert(langMenu(i), 512)
+            Conv.Convert(langMenu(i), VbStrConv.TraditionalChinese)
             i += 1
         End While
-        Conv.Convert(LangBMCLAPI, 512)
+        Conv.Convert(LangBMCLAPI, VbStrConv.TraditionalChinese)
     End Sub
 End Module
 End Namespace
