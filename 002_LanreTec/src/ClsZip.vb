@@ -267,7 +267,7 @@ Start:
         Dim Full As String = My.MappedFileSystem.FullPath(EntryPath)
         Return Full.StartsWith(Base, StringComparison.OrdinalIgnoreCase)
     End Function
-    Private Sub IJC(ByRef i As Long, ByRef j As Long, ByRef buf() As Byte, ByRef FI As System.IO.FileStream)
+    Private Sub StepBack(ByRef i As Long, ByRef j As Long, ByRef buf() As Byte, ByRef FI As System.IO.FileStream)
         j -= 1
         If j = -1 Then
             i -= IObyte
@@ -295,22 +295,22 @@ Start:
             While ibuf > -1
                 Select Case Buf(ibuf)
                     Case 4
-                        IJC(i, ibuf, Buf, FI)
+                        StepBack(i, ibuf, Buf, FI)
                         If Buf(ibuf) = 3 Then
-                            IJC(i, ibuf, Buf, FI)
+                            StepBack(i, ibuf, Buf, FI)
                             If Buf(ibuf) = 75 Then
-                                IJC(i, ibuf, Buf, FI)
+                                StepBack(i, ibuf, Buf, FI)
                                 If Buf(ibuf) = 80 Then
                                     H.Type = Header_Type.File : H.Begin = i + ibuf - Tmp + 1 : H.Lenth = St - i - ibuf + Tmp - 1 : Return H
                                 End If
                             End If
                         End If
                     Case 8
-                        IJC(i, ibuf, Buf, FI)
+                        StepBack(i, ibuf, Buf, FI)
                         If Buf(ibuf) = 7 Then
-                            IJC(i, ibuf, Buf, FI)
+                            StepBack(i, ibuf, Buf, FI)
                             If Buf(ibuf) = 75 Then
-                                IJC(i, ibuf, Buf, FI)
+                                StepBack(i, ibuf, Buf, FI)
                                 If Buf(ibuf) = 80 Then
                                     H.Type = Header_Type.Data : H.Begin = i + ibuf - Tmp + 1 : H.Lenth = St - i - ibuf + Tmp - 1
                                     Return H
@@ -318,11 +318,11 @@ Start:
                             End If
                         End If
                     Case 2
-                        IJC(i, ibuf, Buf, FI)
+                        StepBack(i, ibuf, Buf, FI)
                         If Buf(ibuf) = 1 Then
-                            IJC(i, ibuf, Buf, FI)
+                            StepBack(i, ibuf, Buf, FI)
                             If Buf(ibuf) = 75 Then
-                                IJC(i, ibuf, Buf, FI)
+                                StepBack(i, ibuf, Buf, FI)
                                 If Buf(ibuf) = 80 Then
                                     H.Type = Header_Type.directory : H.Begin = i + ibuf - Tmp + 1 : H.Lenth = St - i - ibuf + Tmp - 1
                                     Return H
@@ -330,11 +330,11 @@ Start:
                             End If
                         End If
                     Case 6
-                        IJC(i, ibuf, Buf, FI)
+                        StepBack(i, ibuf, Buf, FI)
                         If Buf(ibuf) = 5 Then
-                            IJC(i, ibuf, Buf, FI)
+                            StepBack(i, ibuf, Buf, FI)
                             If Buf(ibuf) = 75 Then
-                                IJC(i, ibuf, Buf, FI)
+                                StepBack(i, ibuf, Buf, FI)
                                 If Buf(ibuf) = 80 Then
                                     H.Type = Header_Type.End : H.Begin = i + ibuf - Tmp + 1 : H.Lenth = St - i - ibuf + Tmp - 1
                                     Return H
