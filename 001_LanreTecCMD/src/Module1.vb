@@ -7,30 +7,30 @@ Imports System.Security.Permissions
 Imports System.IO.Compression
 
 Module Module1
-    Private Const St As Long = &H5200I
+    Private Const SettingsStart As Long = &H5200I
     Public mypath As String = IIf(Right(My.Application.Info.DirectoryPath, 1) = "\", My.Application.Info.DirectoryPath, My.Application.Info.DirectoryPath + "\")
     Public M5 As New MD5CryptoServiceProvider '用于计算MD5
     Public strSeparators As Char() = {":"}
     Public CO As New Text.UTF8Encoding
     Public d As New WebClient
-    Public UN, PD As String
+    Public UN, PostData As String
     Public Mode As Byte
-    Public t() As Byte
-    Public t1 As Long
-    Public t2 As Byte
+    Public Field() As Byte
+    Public Pos As Long
+    Public FieldLength As Byte
     Public t3 As Long
-    Public t4 As Byte
-    Public FF() As Byte
+    Public LengthHigh As Byte
+    Public ExeBytes() As Byte
     Public strComplete As String
     Public strWords() As String
     Public tp As Process
     Sub Main()
         Mode = 0
-        t1 = St
-        t1 += 1
+        Pos = SettingsStart
+        Pos += 1
         Try
-            FF = My.Computer.FileSystem.ReadAllBytes(Reflection.Assembly.GetExecutingAssembly.Location)
-            Mode = FF(t1)
+            ExeBytes = My.Computer.FileSystem.ReadAllBytes(Reflection.Assembly.GetExecutingAssembly.Location)
+            Mode = ExeBytes(Pos)
         Catch ex As Exception
             MsgBox(ex.Message)
             MsgBox("错误，请重新运行LanreTec")
@@ -42,28 +42,28 @@ Module Module1
         End If
         If Mode = 3 Then GoTo SG
         '不循环直接跳转
-        t1 += 1
-        t2 = FF(t1)
-        ReDim t(t2 - 1)
-        For I As Integer = 0 To t2 - 1
-            t1 += 1
-            t(I) = FF(t1)
+        Pos += 1
+        FieldLength = ExeBytes(Pos)
+        ReDim Field(FieldLength - 1)
+        For I As Integer = 0 To FieldLength - 1
+            Pos += 1
+            Field(I) = ExeBytes(Pos)
         Next
-        UN = CO.GetString(t)
-        t1 += 1
-        t2 = FF(t1)
-        ReDim t(t2 - 1)
-        For I As Integer = 0 To t2 - 1
-            t1 += 1
-            t(I) = FF(t1)
+        UN = CO.GetString(Field)
+        Pos += 1
+        FieldLength = ExeBytes(Pos)
+        ReDim Field(FieldLength - 1)
+        For I As Integer = 0 To FieldLength - 1
+            Pos += 1
+            Field(I) = ExeBytes(Pos)
         Next
-        PD = "username=" + UN + "&hash=" + CO.GetString(t) + "&launcher=LanreTec"
+        PostData = "username=" + UN + "&hash=" + CO.GetString(Field) + "&launcher=LanreTec"
         Select Case Mode
             Case 1
                 Console.WriteLine("正在使用MineLogin登陆")
                 Dim result As String
                 Try
-                    result = http_post("http://www.minelogin.cc/ml/login.php", CO.GetBytes(PD))
+                    result = http_post("http://www.minelogin.cc/ml/login.php", CO.GetBytes(PostData))
                 Catch ex As Exception
                     MsgBox(ex.Message)
                     Exit Sub
@@ -97,7 +97,7 @@ Module Module1
                 Console.WriteLine("正在进行正版登陆验证")
                 Dim result As String
                 Dim words() As String
-                result = http_post("https://login.minecraft.net", CO.GetBytes("user=" + UN + "&password=" + CO.GetString(t) + "&version=14"), 1)
+                result = http_post("https://login.minecraft.net", CO.GetBytes("user=" + UN + "&password=" + CO.GetString(Field) + "&version=14"), 1)
                 words = result.Split(Chr(58))
                 If UBound(words) <> 5 Then
                     MsgBox("登录失败" + vbNewLine + result)
@@ -109,7 +109,7 @@ Module Module1
                 Console.WriteLine("正在使用skinme登陆")
                 Dim ul As skinme.UserList
                 Dim SplitData() As String
-                ul = GetUserListFromSkinme(UN, CO.GetString(t))
+                ul = GetUserListFromSkinme(UN, CO.GetString(Field))
                 If ul.IsErr Then
                     Exit Sub
                 End If
@@ -120,13 +120,13 @@ Module Module1
                     For i = 0 To UBound(ul.List)
                         Console.WriteLine((i + 1).ToString() + ":" + ul.List(i))
                     Next
-                    Dim c As Char = ChrW(Console.Read())
-                    If (Int(Val(c)) <= 0) Or (Int(Val(c)) > UBound(ul.List) + 1) Then
+                    Dim Choice As Char = ChrW(Console.Read())
+                    If (Int(Val(Choice)) <= 0) Or (Int(Val(Choice)) > UBound(ul.List) + 1) Then
                         MsgBox("输入错误！")
                         End
                     End If
-                    Dim c2 As String = getUserDataFromSkinme(ul.Name, ul.Pwd, ul.[char](Val(c) - 1))
-                    SplitData = c2.Split(Chr(58))
+                    Dim UserData As String = getUserDataFromSkinme(ul.Name, ul.Pwd, ul.[char](Val(Choice) - 1))
+                    SplitData = UserData.Split(Chr(58))
                     Select Case SplitData(0)
                         Case 0
                             MsgBox("登录失败！" + vbNewLine + SplitData(1))
@@ -144,43 +144,43 @@ SG:
     End Sub
     Sub SG(ByVal UN1 As String)
         Dim JavaOption, GameOption As String
-        Dim b As Byte, opt As String
+        Dim Kind As Byte, OldPath As String
         Try
-            t1 += 1
-            t2 = FF(t1)
-            b = t2
-            If b = 1 Then
-                t1 += 1
-                t2 = FF(t1)
-                ReDim t(t2 - 1)
-                For I As Integer = 0 To t2 - 1
-                    t1 += 1
-                    t(I) = FF(t1)
+            Pos += 1
+            FieldLength = ExeBytes(Pos)
+            Kind = FieldLength
+            If Kind = 1 Then
+                Pos += 1
+                FieldLength = ExeBytes(Pos)
+                ReDim Field(FieldLength - 1)
+                For I As Integer = 0 To FieldLength - 1
+                    Pos += 1
+                    Field(I) = ExeBytes(Pos)
                 Next
-                opt = CO.GetString(t)
+                OldPath = CO.GetString(Field)
             End If
-            t1 += 1
-            t2 = FF(t1)
-            ReDim t(t2 - 1)
-            For I As Integer = 0 To t2 - 1
-                t1 += 1
-                t(I) = FF(t1)
+            Pos += 1
+            FieldLength = ExeBytes(Pos)
+            ReDim Field(FieldLength - 1)
+            For I As Integer = 0 To FieldLength - 1
+                Pos += 1
+                Field(I) = ExeBytes(Pos)
             Next
-            JavaOption = CO.GetString(t)
-            t1 += 1
-            t2 = FF(t1)
-            t1 += 1
-            t4 = FF(t1)
-            ReDim t(t4 * 256 + (t2 - 1))
-            For I As Integer = 0 To t4 * 256 + (t2 - 1)
-                t1 += 1
-                t(I) = FF(t1)
+            JavaOption = CO.GetString(Field)
+            Pos += 1
+            FieldLength = ExeBytes(Pos)
+            Pos += 1
+            LengthHigh = ExeBytes(Pos)
+            ReDim Field(LengthHigh * 256 + (FieldLength - 1))
+            For I As Integer = 0 To LengthHigh * 256 + (FieldLength - 1)
+                Pos += 1
+                Field(I) = ExeBytes(Pos)
             Next
-            GameOption = Replace(CO.GetString(t), "%UN", UN1)
-            If b = 1 Then
-                Start_Game(JavaOption, GameOption, 1, opt)
+            GameOption = Replace(CO.GetString(Field), "%UN", UN1)
+            If Kind = 1 Then
+                Start_Game(JavaOption, GameOption, 1, OldPath)
             End If
-            If b = 2 Then
+            If Kind = 2 Then
                 Start_Game(JavaOption, GameOption)
             End If
         Catch ex As Exception
@@ -235,14 +235,14 @@ SG:
         End Try
     End Function
     Private Sub Start_Game(ByVal JavaCMD As String, ByVal GameCMD As String, Optional ByVal OLD As Byte = 0, Optional ByVal Path As String = "")
-        Dim a As Object
+        Dim Env As Object
         Dim Shell = CreateObject("Wscript.Shell")
-        a = Shell.Environment("Process")
+        Env = Shell.Environment("Process")
         If Path = "" Then Path = mypath
         If OLD = 1 Then
-            a("APPDATA") = Path
+            Env("APPDATA") = Path
         Else
-            a("APPDATA") = mypath
+            Env("APPDATA") = mypath
         End If
         tp = New Process
         With tp.StartInfo
